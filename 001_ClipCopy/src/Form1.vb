@@ -15,6 +15,7 @@ Public Class Form1
         Dim clipText = fr.ReadToEnd
         fr.Close()
         Clipboard.SetDataObject(clipText)
+        Menu = Nothing ' Mono sets the menu on the window after Load, which Close has destroyed.
         Me.Close()
 
     End Sub

@@ -18,11 +18,12 @@ Public Class Form1
         Writer.Write(pastedata)
         Writer.Flush()
         Writer.Close()
+        Menu = Nothing ' Mono sets the menu on the window after Load, which Close has destroyed.
         Me.Close()
     End Sub
 
     Function apath() ' return path of my current executable file (with \ at the end)
-        Dim p As Object = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.GetName.CodeBase)
+        Dim p As Object = System.IO.Path.GetDirectoryName(New Uri(System.Reflection.Assembly.GetExecutingAssembly.GetName.CodeBase).LocalPath)
         ' Mid from Len(p) yields the last character, so only one backslash ends the path.
         If Mid(p, Len(p)) <> "\" Then
             apath = p & "\"

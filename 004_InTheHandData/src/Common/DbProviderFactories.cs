@@ -73,7 +73,7 @@ namespace InTheHand.Data.Common
             }
 
             // now search the local app directory for "data" assemblies not in the registry ...
-            string appPath = Path.GetDirectoryName(Assembly.GetCallingAssembly().GetName().CodeBase);
+            string appPath = Path.GetDirectoryName(new Uri(Assembly.GetCallingAssembly().GetName().CodeBase).LocalPath);
             // Files in the app folder matching "*.Data*.dll" are added unless the path contains
             // "v2"; an assembly found both here and in the registry is loaded twice.
             foreach (string sFile in Directory.GetFiles(appPath, "*.Data*.dll"))
