@@ -70,7 +70,7 @@ Public Class Form4
         rs3.Close()
         ' The whole table is opened only to read its column names. The list shows the fields in
         ' the table's column order.
-        rs3.Open("SELECT * FROM [" & tabelle & "]", cn, LockType.adLockOptimistic)
+        rs3.Open("SELECT * FROM [" & tabelle & "]", cn, LockType.Optimistic)
         Dim fel As InTheHand.Data.Adoce.Field
         Dim s As Object
 
