@@ -10,4 +10,15 @@ Partial Public Class Form1
 #Region " Windows Form Designer generated code "
 
 #End Region
+
+    ''' <summary>
+    ''' Fits the database window and the views to the window's size, below the 16-pixel header.
+    ''' </summary>
+    Sub initScreen()
+        For Each p As Panel In New Panel() {Panel00, Panel11, Panel22, Panel44, Panel66, Panel77, Panel88, Panel99, Panel33}
+            If p Is Nothing Then Continue For
+            p.Width = ClientSize.Width
+            p.Height = ClientSize.Height - 16
+        Next
+    End Sub
 End Class

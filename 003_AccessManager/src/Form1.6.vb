@@ -211,7 +211,7 @@ Partial Public Class Form1
 
     Private Sub MenuItem8_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem8.Click
         InputPanel1.Enabled = False
-        Dim f2 = New Form2
+        Dim f2 = New Kalender
         f2.Show()
 
     End Sub

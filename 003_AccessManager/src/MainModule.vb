@@ -13,7 +13,7 @@ Module MainModule
 
     Public TL As New TreeList
     Public TX2 As Object
-    Public Ei As New Form2
+    Public Ei As New Kalender
     Public F4 As New Form4
 
     Public texX As New System.Windows.Forms.TextBox
@@ -199,4 +199,122 @@ Module MainModule
     End Function
     Public Declare Function GetUserDefaultLangID Lib "Coredll" () As Int32
     Public Declare Function GetFileAttributes Lib "coredll" Alias "GetFileAttributesW" (ByVal lpFileName As String) As Integer
+    ''' <summary>
+    ''' Language of the texts: 0 German, 1 English (readSprache sets it from the system).
+    ''' </summary>
+    Public Sprache As Integer = 1
+    ''' <summary>
+    ''' Folder of the program with a trailing backslash (apath).
+    ''' </summary>
+    Public Pfad As String
+    ''' <summary>
+    ''' False while a view is being built; the handlers that react to list changes wait for True.
+    ''' </summary>
+    Public Power As Boolean = True
+    ''' <summary>
+    ''' The shareware state: the program starts unregistered.
+    ''' </summary>
+    Public Share As Boolean = True
+    Public Const vbHourglass = 11
+    ''' <summary>
+    ''' Addresses for mail and web links (the program's own were not kept; set them here).
+    ''' </summary>
+    Public Const MailAddress = "mailto:support@example.com"
+    Public Const WebAddress = "https://www.example.com/"
+
+    ''' <summary>
+    ''' German (primary language 7) gives 0, any other language 1.
+    ''' </summary>
+    Public Sub readSprache()
+        Sprache = If((GetUserDefaultLangID() And &H3FF) = 7, 0, 1)
+    End Sub
+
+    Public Function apath() As String
+        Dim programpath As String = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().Location)
+        Return If(programpath.EndsWith("\"), programpath, programpath & "\")
+    End Function
+
+    ''' <summary>
+    ''' 11 (vbHourglass) shows the wait cursor, anything else the default cursor.
+    ''' </summary>
+    Public Sub mouse(ByVal strState As Object)
+        If strState = vbHourglass Then
+            System.Windows.Forms.Cursor.Current = Cursors.WaitCursor
+        Else
+            System.Windows.Forms.Cursor.Current = Cursors.Default
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Tells that the function needs the registered version.
+    ''' </summary>
+    Public Sub msgShare()
+        If Sprache = 0 Then
+            MsgBox("Diese Funktion ist nur in der registrierten Vollversion verfügbar.", MsgBoxStyle.Information, "Shareware...")
+        Else
+            MsgBox("This function is available in the registered full version only.", MsgBoxStyle.Information, "Shareware...")
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Brings the form to the front (on the device found by its window class).
+    ''' </summary>
+    Public Sub vorne(ByVal m As Form, ByVal windowClass As String)
+        m.BringToFront()
+        m.Activate()
+    End Sub
+
+    ''' <summary>
+    ''' The extension of a file name without the dot: "\x\data.cdb" gives "cdb".
+    ''' </summary>
+    Public Function datei3(ByVal dateipfad As String) As String
+        Return Mid(System.IO.Path.GetExtension(dateipfad), 2)
+    End Function
+
+    ''' <summary>
+    ''' The file name of a path: "\x\data.cdb" gives "data.cdb".
+    ''' </summary>
+    Public Function datei12(ByVal dateipfad As String) As String
+        Return Mid(dateipfad, InStrRev(Replace(dateipfad, "/", "\"), "\") + 1)
+    End Function
+
+    ''' <summary>
+    ''' Starts a program file with its arguments and waits until it ends.
+    ''' </summary>
+    Public Sub Shellx(ByVal datei As String, ByVal args As String)
+        Dim p = Process.Start(New ProcessStartInfo(datei, args) With {.UseShellExecute = False})
+        p.WaitForExit()
+    End Sub
+
+    Public Sub Programminfo2()
+        Dim n = System.Reflection.Assembly.GetExecutingAssembly().GetName()
+        MsgBox(Application.ProductName & vbCrLf & "Version " & n.Version.ToString(), MsgBoxStyle.Information, "Info...")
+    End Sub
+
+    Public Sub mailTorvirel()
+        Process.Start(MailAddress)
+    End Sub
+
+    Public Sub wwwTorvirel()
+        Process.Start(WebAddress)
+    End Sub
+
+    ''' <summary>
+    ''' Saves the settings and ends the program.
+    ''' </summary>
+    Public Sub BeendenXP()
+        speichern()
+        Application.Exit()
+    End Sub
 End Module
+
+''' <summary>
+''' Sorts the files of a folder by name, ignoring case.
+''' </summary>
+Public Class myReverserClass
+    Implements IComparer
+
+    Public Function Compare(ByVal x As Object, ByVal y As Object) As Integer Implements IComparer.Compare
+        Return String.Compare(CType(x, System.IO.FileInfo).Name, CType(y, System.IO.FileInfo).Name, StringComparison.OrdinalIgnoreCase)
+    End Function
+End Class

@@ -1,0 +1,37 @@
+''' <summary>
+''' The date picker of the calendar window (Kalender): on the device a native picker window put
+''' into Kalender's Panel1, here a MonthCalendar control.
+''' </summary>
+Module DT_Picker
+
+    ''' <summary>
+    ''' The calendar window the table and form views show for a datetime field.
+    ''' </summary>
+    Public KX As New Kalender
+
+    ''' <summary>
+    ''' Puts a picker of the given size into the panel whose text is panelName, in the newest
+    ''' open form that has one; returns the picker's handle.
+    ''' </summary>
+    Public Function Load_DTPicker2(ByVal formHandle As IntPtr, ByVal panelName As String, ByVal top As Integer, ByVal width As Integer, ByVal height As Integer) As IntPtr
+        Dim panel As Control = Nothing
+        For Each f As Form In Application.OpenForms
+            panel = If(f.Controls.Cast(Of Control)().FirstOrDefault(Function(c) c.Text = panelName), panel)
+        Next
+        Dim picker As New MonthCalendar
+        picker.MaxSelectionCount = 1
+        picker.Location = New Point(0, top)
+        picker.Size = New Size(width, height)
+        panel.Controls.Add(picker)
+        Return picker.Handle
+    End Function
+
+    Public Sub DTPicker_SetDate(ByVal picker As IntPtr, ByVal datum As Date)
+        CType(Control.FromHandle(picker), MonthCalendar).SetDate(datum)
+    End Sub
+
+    Public Function getDTP_Time(ByVal picker As IntPtr) As Date
+        Return CType(Control.FromHandle(picker), MonthCalendar).SelectionStart
+    End Function
+
+End Module
