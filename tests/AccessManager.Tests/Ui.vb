@@ -1,0 +1,94 @@
+''' <summary>
+''' Runs test code the way the program runs: on an STA thread with its own message loop, and
+''' answers the message boxes it shows.
+''' </summary>
+Public Module Ui
+
+    ''' <summary>
+    ''' Titles of the message boxes shown during the last Run, in order.
+    ''' </summary>
+    Public Shown As New List(Of String)
+
+    ''' <summary>
+    ''' How the next message boxes are answered (OK when the box has no such button).
+    ''' </summary>
+    Public Answer As DialogResult = DialogResult.OK
+
+    Public Sub Run(ByVal work As Action)
+        Dim failure As Exception = Nothing
+        Shown.Clear()
+        Dim t As New Threading.Thread(
+            Sub()
+                Dim timer As New Timer With {.Interval = 50}
+                AddHandler timer.Tick, AddressOf CloseMessageBoxes
+                timer.Start()
+                Try
+                    work()
+                Catch ex As Exception
+                    failure = ex
+                End Try
+                timer.Stop()
+                For Each f In Application.OpenForms.Cast(Of Form)().ToList()
+                    f.Dispose()
+                Next
+            End Sub)
+        t.SetApartmentState(Threading.ApartmentState.STA)
+        t.Start()
+        t.Join()
+        Answer = DialogResult.OK
+        If failure IsNot Nothing Then Throw New Exception(failure.Message, failure)
+    End Sub
+
+    Private Sub CloseMessageBoxes(ByVal sender As Object, ByVal e As EventArgs)
+        For Each f In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.GetType().Name = "MessageBoxForm").ToList()
+            Shown.Add(f.Text)
+            Dim b = f.Controls.OfType(Of Button)().FirstOrDefault(Function(x) x.DialogResult = Answer)
+            If b Is Nothing Then f.Close() Else b.PerformClick()
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Lets the forms handle their pending messages.
+    ''' </summary>
+    Public Sub Pump()
+        For i = 1 To 5
+            Application.DoEvents()
+            Threading.Thread.Sleep(10)
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' A new folder for one test, as a device path (\tmp\...).
+    ''' </summary>
+    Public Function NewFolder() As String
+        Dim d = Path.Combine(Path.GetTempPath(), "am-" & Guid.NewGuid().ToString("N").Substring(0, 8))
+        Directory.CreateDirectory(d)
+        Return d
+    End Function
+
+    Public Function Device(ByVal localPath As String) As String
+        Return localPath.Replace("/", "\")
+    End Function
+
+    ''' <summary>
+    ''' Makes a .cdb with a table Kunden (Name varchar(20), Jahre int, Aktiv bit, Seit datetime)
+    ''' of three records and an empty table Orte, and opens it as the program's connection cn.
+    ''' </summary>
+    Public Function MakeDatabase(ByVal folder As String) As String
+        Dim file = Device(Path.Combine(folder, "test.cdb"))
+        Dim rs As New Recordset
+        rs.Open("CREATE DATABASE '" & file & "'")
+        Access_Manager.AccessManager.cn = New AdoceConnection
+        Access_Manager.AccessManager.cn.Open(file)
+        For Each stmt In {"create table [Kunden] (Name varchar(20), Jahre int, Aktiv bit, Seit datetime)",
+                         "create table [Orte] (Ort varchar(50))",
+                         "INSERT INTO [Kunden] VALUES ('Anna', 31, 1, '2020-05-01 00:00:00')",
+                         "INSERT INTO [Kunden] VALUES ('Bernd', 45, 0, '2021-06-02 00:00:00')",
+                         "INSERT INTO [Kunden] VALUES ('Carla', 27, 1, '2022-07-03 00:00:00')"}
+            rs.Open(stmt, Access_Manager.AccessManager.cn)
+        Next
+        Access_Manager.AccessManager.dropfile = file
+        Return file
+    End Function
+
+End Module
