@@ -4,11 +4,11 @@ Imports System.runtime.InteropServices
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
-    Private Sub PictureBox12_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub PictureBox12_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles PictureBox12.Click
         unvisible()
 
     End Sub
-    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         ' Only the full version writes; the shareware version shows msgShare instead.
         If Share = True Then
             ' Moves the recordset to the grid's current row so the edit lands on that record.
@@ -34,14 +34,14 @@ Partial Public Class Form1
         TextBox2.Text = ""
     End Sub
 
-    Private Sub Button11_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button11_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button11.Click
         GrayButton()
         Button11.BackColor = Color.LightGreen
         ID = 0
         Annimation()
 
     End Sub
-    Private Sub Button12_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button12_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button12.Click
         GrayButton()
         Button12.BackColor = Color.LightGreen
         TextBox2.Text = ""
@@ -64,7 +64,7 @@ Partial Public Class Form1
 
     End Sub
 
-    Private Sub Button2_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button2_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
         Dim f3 = New Form3
         TX3 = TextBox2
         TX2 = rs.Fields(DataGrid1.CurrentCell.ColumnNumber).Name
@@ -72,7 +72,7 @@ Partial Public Class Form1
     End Sub
 
 
-    Private Sub ListView2_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub ListView2_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ListView2.SelectedIndexChanged
         ' The field list for the second table is only filled while CheckBox3 is checked.
         If Not CheckBox3.Checked Then Exit Sub
         Dim x As Object = ListView2.SelectedIndices(0)
@@ -92,7 +92,7 @@ Partial Public Class Form1
         ComboBox5.SelectedIndex = 0
     End Sub
 
-    Private Sub Button14_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button14_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button14.Click
         GrayButton()
         Button14.BackColor = Color.LightGreen
         TextBox2.Text = ""
@@ -103,7 +103,7 @@ Partial Public Class Form1
 
     End Sub
 
-    Private Sub Button7_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button7_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button7.Click
         Dim x = rs.AbsolutePosition
         ' AbsolutePosition is 1-based, so at record 1 it beeps and stays put.
         If Not x > 1 Then Dim snd = New Sound : snd.Play(Pfad & "piep.wav") : Exit Sub
@@ -111,7 +111,7 @@ Partial Public Class Form1
         showFields(x)
     End Sub
 
-    Private Sub Button8_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button8_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button8.Click
         Dim y = rs.Count
         Dim x = rs.AbsolutePosition
         ' The shareware version cannot move past record 3, because moving on from 3 to 4 is
@@ -128,7 +128,7 @@ Partial Public Class Form1
     Private Sub Panel1_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs)
     End Sub
 
-    Private Sub Button6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button6.Click
         If Not Share = True Then msgShare() : Exit Sub
         If col = -1 Then Exit Sub
         ' In the form view each grid row is one field, so the row number is also the field index.
@@ -143,16 +143,16 @@ Partial Public Class Form1
         TextBox3.Text = ""
     End Sub
 
-    Private Sub Button9_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button9_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button9.Click
         showFields(1)
     End Sub
 
-    Private Sub Button10_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button10_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button10.Click
         showFields(rs.Count)
 
     End Sub
 
-    Private Sub Button19_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button19_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button19.Click
         Dim x
         ' The input box offers 1 as its default.
         If Sprache = 0 Then x = InputBox("Sprung zum Datensatz...", "Eingabe...", 1)
@@ -193,7 +193,7 @@ Partial Public Class Form1
         If Share = True Then Timer2.Enabled = True
     End Sub
 
-    Private Sub Button5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button5.Click
         Dim F3 = New Form3
         TX3 = TextBox3
         col = C1FlexGrid1.Row
@@ -216,7 +216,7 @@ Partial Public Class Form1
 
     End Sub
 
-    Private Sub ListView1_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub ListView1_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ListView1.SelectedIndexChanged
         RadioButton3.Checked = True
     End Sub
 
@@ -331,7 +331,7 @@ Partial Public Class Form1
 
     End Sub
 
-    Private Sub TextBox2_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub TextBox2_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox2.GotFocus
         If tast = True Then InputPanel1.Enabled = True
         FocusX = 2 : focusY()
 
@@ -397,7 +397,7 @@ Partial Public Class Form1
         If tast = True Then InputPanel1.Enabled = False
     End Sub
 
-    Private Sub Form1_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs)
+    Private Sub Form1_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         ' Saves whenever the form closes.
         speichern()
 

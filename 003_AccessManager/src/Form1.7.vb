@@ -107,7 +107,7 @@ Partial Public Class Form1
         If tast = True Then InputPanel1.Enabled = True
     End Sub
     '******************************************************************************************************
-    Private Sub TextBox3_GotFocus(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub TextBox3_GotFocus(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBox3.GotFocus
         If tast = True Then InputPanel1.Enabled = True
         ' This marks TextBox3 as the target of the clipboard menu items, which focusY then
         ' enables.

@@ -177,7 +177,7 @@ Public Class TreeList
             ReDim Preserve startfolder(z) 'änderung
             ' This drops the leading backslash and keeps at most 255 characters, so "\Temp" is
             ' stored as "Temp".
-            startfolder(z) = Mid(Replace(PathInfo, "/", "\"), 2, 255)
+            startfolder(z) = Mid(Replace(Replace(PathInfo, "\/", "\"), "/", "\"), 2, 255)
         Next
         ' The whole array is sorted, slot 0 included. Its Nothing entry sorts lowest and stays at
         ' index 0.
