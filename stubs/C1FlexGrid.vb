@@ -72,12 +72,17 @@ Namespace C1.Win.C1FlexGrid
             End Get
         End Property
 
+        ''' <summary>
+        ''' A cell's value; text put into a Boolean row is converted ("True", "1", "" for no value).
+        ''' </summary>
         Default Public Property Item(ByVal row As Integer, ByVal col As Integer) As Object
             Get
                 Return Grid.Rows(row).Cells(col).Value
             End Get
             Set(ByVal value As Object)
-                Grid.Rows(row).Cells(col).Value = value
+                Dim cell = Grid.Rows(row).Cells(col)
+                If TypeOf cell Is DataGridViewCheckBoxCell AndAlso TypeOf value Is String Then value = CStr(value) <> "" AndAlso CBool(value)
+                cell.Value = value
             End Set
         End Property
 
@@ -193,12 +198,15 @@ Namespace C1.Win.C1FlexGrid
             m_row = row
         End Sub
 
+        ''' <summary>
+        ''' At least the height the grid's font needs: Mono draws no text in a cell lower than that.
+        ''' </summary>
         Public Property Height() As Integer
             Get
                 Return m_row.Height
             End Get
             Set(ByVal value As Integer)
-                m_row.Height = value
+                m_row.Height = Math.Max(value, m_row.DataGridView.Font.Height + 8)
             End Set
         End Property
 
