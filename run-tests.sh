@@ -4,8 +4,8 @@
 # windows get activated as on the device. Ends with "N passed, N failed".
 set -u
 cd "$(dirname "$0")"
-if [ -z "${DISPLAY:-}" ]; then exec xvfb-run -a -s "-screen 0 800x600x24" ./run-tests.sh "$@"; fi
-if [ -n "${XAUTHORITY:-}" ] && ! pgrep -x openbox >/dev/null; then openbox >/dev/null 2>&1 & fi
+if [ -z "${DISPLAY:-}" ]; then exec xvfb-run -a -s "-screen 0 800x600x24" env TESTS_XVFB=1 ./run-tests.sh "$@"; fi
+if [ -n "${TESTS_XVFB:-}" ]; then openbox >/dev/null 2>&1 & sleep 1; fi
 dotnet build AccessManager.slnx -nologo -v q || exit 1
 runner="${NUGET_PACKAGES:-$HOME/.nuget/packages}/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe"
 export MONO_IOMAP=all

@@ -91,4 +91,47 @@ Public Module Ui
         Return file
     End Function
 
+    ''' <summary>
+    ''' Starts the main window as Module1 does, with no settings, and opens file through the
+    ''' recent list as a user does (Öffnen, the list entry, OK).
+    ''' </summary>
+    Public Function OpenMainWindow(ByVal file As String) As Form1
+        Dim dir = Path.GetDirectoryName(GetType(Form1).Assembly.Location)
+        System.IO.File.Delete(Path.Combine(dir, "Access Manager.ini"))
+        System.IO.File.WriteAllLines(Path.Combine(dir, "Filelist.ini"), {"1", file})
+        Dim f As New Form1
+        f.Show()
+        Pump()
+        f.Button11.PerformClick()
+        f.RadioButton3.Checked = True
+        f.ListView1.Items(0).Selected = True
+        f.Button4.PerformClick()
+        Pump()
+        Return f
+    End Function
+
+    ''' <summary>
+    ''' Selects a table in the database window.
+    ''' </summary>
+    Public Sub SelectTable(ByVal f As Form1, ByVal name As String)
+        f.ListView2.Items.Cast(Of ListViewItem)().First(Function(i) i.Text = name).Selected = True
+    End Sub
+
+    ''' <summary>
+    ''' Clicks a cell of the table view's grid.
+    ''' </summary>
+    Public Sub ClickCell(ByVal f As Form1, ByVal row As Integer, ByVal column As Integer)
+        f.DataGrid1.CurrentCell = New DataGridCell(row, column)
+        GetType(Control).GetMethod("OnMouseUp", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f.DataGrid1, {New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0)})
+    End Sub
+
+    ''' <summary>
+    ''' The records of a query as lines of field texts joined by |.
+    ''' </summary>
+    Public Function Rows(ByVal sql As String) As String()
+        Dim rs As New Recordset
+        rs.Open(sql, Access_Manager.AccessManager.cn)
+        Return rs.Cast(Of FieldCollection)().Select(Function(r) String.Join("|", r.Cast(Of Field)().Select(Function(x) x.ToString()))).ToArray()
+    End Function
+
 End Module

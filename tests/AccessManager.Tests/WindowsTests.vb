@@ -43,7 +43,10 @@ Public Class WindowsTests
                 Dim f As New Form4
                 f.Show()
                 f.Activate()
-                Pump()
+                For i = 1 To 100
+                    If f.ListBox1.Items.Count > 0 Then Exit For
+                    Pump()
+                Next
                 Assert.Equal({"Name", "Jahre", "Aktiv", "Seit"}, f.ListBox1.Items.Cast(Of String)().ToArray())
                 f.Button1.PerformClick()
                 f.Button4.PerformClick()
@@ -83,18 +86,21 @@ Public Class WindowsTests
     <Fact>
     Public Sub MessageWindowShowsTheTextAndReturnsOk()
         Dim result As Object = Nothing
+        Dim seen As String = Nothing
         Run(Sub()
                 Dim t As New Timer With {.Interval = 100}
+                Dim ticks = 0
                 AddHandler t.Tick, Sub()
-                                       If Not mb.Visible Then Return
+                                       ticks += 1
+                                       If Not mb.Visible OrElse (mb.Label1.Text <> "Titel" And ticks < 50) Then Return
                                        t.Stop()
-                                       Assert.Equal("Titel", mb.Label1.Text)
-                                       Assert.Equal("Ein Text", mb.TextBox1.Text)
+                                       seen = mb.Label1.Text & "|" & mb.TextBox1.Text
                                        mb.Button1.PerformClick()
                                    End Sub
                 t.Start()
                 result = MsgBoxB("Ein Text", vbInformation, "Titel")
             End Sub)
+        Assert.Equal("Titel|Ein Text", seen)
         Assert.Equal(4, result)
     End Sub
 
