@@ -314,9 +314,9 @@ Partial Public Class Form1
             rs.AbsolutePosition = aa
 
             For i = 1 To Z
-                s &= rs.Fields(i).ToString
-                ' Fields are tab-separated with no trailing tab. With 3 visible columns, fields 1
-                ' to 4 are joined with 3 tabs.
+                s &= rs.Fields(i - 1).ToString
+                ' Fields are tab-separated with no trailing tab. With 3 visible columns, fields 0
+                ' to 3 are joined with 3 tabs.
                 If i < Z Then s &= Chr(9)
             Next i
             Copyx = s

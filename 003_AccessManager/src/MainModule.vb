@@ -217,7 +217,8 @@ Module MainModule
     Public Share As Boolean = True
     Public Const vbHourglass = 11
     ''' <summary>
-    ''' Addresses for mail and web links (the program's own were not kept; set them here).
+    ''' Addresses for mail and web links, handed to the system's handler (xdg-open). The program's
+    ''' own were not kept; set them here.
     ''' </summary>
     Public Const MailAddress = "mailto:support@example.com"
     Public Const WebAddress = "https://www.example.com/"
@@ -292,11 +293,11 @@ Module MainModule
     End Sub
 
     Public Sub mailTorvirel()
-        Process.Start(MailAddress)
+        Process.Start("xdg-open", MailAddress)
     End Sub
 
     Public Sub wwwTorvirel()
-        Process.Start(WebAddress)
+        Process.Start("xdg-open", WebAddress)
     End Sub
 
     ''' <summary>

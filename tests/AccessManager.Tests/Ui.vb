@@ -14,6 +14,11 @@ Public Module Ui
     ''' </summary>
     Public Answer As DialogResult = DialogResult.OK
 
+    ''' <summary>
+    ''' What the next input boxes are answered with.
+    ''' </summary>
+    Public InputText As String = ""
+
     Public Sub Run(ByVal work As Action)
         Dim failure As Exception = Nothing
         Shown.Clear()
@@ -40,9 +45,18 @@ Public Module Ui
     End Sub
 
     Private Sub CloseMessageBoxes(ByVal sender As Object, ByVal e As EventArgs)
+        For Each f In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.GetType() Is GetType(Form) AndAlso x.AcceptButton IsNot Nothing).ToList()
+            Shown.Add(f.Text)
+            f.Controls.OfType(Of TextBox)().First().Text = InputText
+            f.AcceptButton.PerformClick()
+        Next
+        For Each f In Application.OpenForms.OfType(Of msgboxX)().Where(Function(x) x.Visible AndAlso x.Label1.Text = CStr(mbTitel)).ToList()
+            Shown.Add(f.Label1.Text & "|" & f.TextBox1.Text)
+            f.Button1.PerformClick()
+        Next
         For Each f In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.GetType().Name = "MessageBoxForm").ToList()
             Shown.Add(f.Text)
-            Dim b = f.Controls.OfType(Of Button)().FirstOrDefault(Function(x) x.DialogResult = Answer)
+            Dim b = f.Controls.OfType(Of Button)().FirstOrDefault(Function(x) x.Text = Answer.ToString())
             If b Is Nothing Then f.Close() Else b.PerformClick()
         Next
     End Sub

@@ -86,21 +86,8 @@ Public Class WindowsTests
     <Fact>
     Public Sub MessageWindowShowsTheTextAndReturnsOk()
         Dim result As Object = Nothing
-        Dim seen As String = Nothing
-        Run(Sub()
-                Dim t As New Timer With {.Interval = 100}
-                Dim ticks = 0
-                AddHandler t.Tick, Sub()
-                                       ticks += 1
-                                       If Not mb.Visible OrElse (mb.Label1.Text <> "Titel" And ticks < 50) Then Return
-                                       t.Stop()
-                                       seen = mb.Label1.Text & "|" & mb.TextBox1.Text
-                                       mb.Button1.PerformClick()
-                                   End Sub
-                t.Start()
-                result = MsgBoxB("Ein Text", vbInformation, "Titel")
-            End Sub)
-        Assert.Equal("Titel|Ein Text", seen)
+        Run(Sub() result = MsgBoxB("Ein Text", vbInformation, "Titel"))
+        Assert.Equal({"Titel|Ein Text"}, Shown.ToArray())
         Assert.Equal(4, result)
     End Sub
 
