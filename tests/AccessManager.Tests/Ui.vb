@@ -27,6 +27,9 @@ Public Module Ui
                 Dim timer As New Timer With {.Interval = 50}
                 AddHandler timer.Tick, AddressOf CloseMessageBoxes
                 timer.Start()
+                KX = New Kalender
+                TL = New TreeList
+                mb = New msgboxX
                 Try
                     work()
                 Catch ex As Exception
