@@ -47,13 +47,16 @@ Public Module Ui
         If failure IsNot Nothing Then Throw New Exception(failure.Message, failure)
     End Sub
 
+    Private waited As Integer
+
     Private Sub CloseMessageBoxes(ByVal sender As Object, ByVal e As EventArgs)
         For Each f In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.GetType() Is GetType(Form) AndAlso x.AcceptButton IsNot Nothing).ToList()
             Shown.Add(f.Text)
             f.Controls.OfType(Of TextBox)().First().Text = InputText
             f.AcceptButton.PerformClick()
         Next
-        For Each f In Application.OpenForms.OfType(Of msgboxX)().Where(Function(x) x.Visible AndAlso x.Label1.Text = CStr(mbTitel)).ToList()
+        waited = If(mb.Visible, waited + 1, 0)
+        For Each f In Application.OpenForms.OfType(Of msgboxX)().Where(Function(x) x.Visible AndAlso (x.Label1.Text = CStr(mbTitel) Or waited > 40)).ToList()
             Shown.Add(f.Label1.Text & "|" & f.TextBox1.Text)
             f.Button1.PerformClick()
         Next
