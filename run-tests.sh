@@ -12,7 +12,7 @@ export MONO_IOMAP=all
 passed=0; failed=0
 for dll in tests/*/bin/Debug/net48/*.Tests.dll; do
   xml="$(mktemp)"
-  mono "$runner" "$dll" -noshadow -parallel none -xml "$xml"
+  timeout 900 mono "$runner" "$dll" -noshadow -parallel none -xml "$xml"
   p=$(grep -o 'result="Pass"' "$xml" | wc -l); f=$(grep -o 'result="Fail"' "$xml" | wc -l)
   [ -s "$xml" ] || f=$((f + 1))
   passed=$((passed + p)); failed=$((failed + f)); rm -f "$xml"

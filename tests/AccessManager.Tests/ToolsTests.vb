@@ -231,7 +231,8 @@ Public Class ToolsTests
                         b.PerformClick()
                     Next
                     f.MenuItem23.PerformClick()
-                    Assert.Contains(Path.Combine(ExeDir, "Access Manager-en.txt"), mb.TextBox1.Text.Replace("\", "/"))
+                    Assert.Contains(Path.Combine(ExeDir, "Access Manager-en.txt"), CStr(mbText).Replace("\", "/"))
+                    Assert.Contains("Open a database", CStr(mbText))
                     f.MenuItem3.PerformClick()
                 End Sub)
         Finally
