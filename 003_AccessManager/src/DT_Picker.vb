@@ -1,6 +1,6 @@
 ''' <summary>
 ''' The date picker of the calendar window (Kalender): on the device a native picker window put
-''' into Kalender's Panel1, here a MonthCalendar control.
+''' into Kalender's Panel1, here a DateTimePicker control.
 ''' </summary>
 Module DT_Picker
 
@@ -18,8 +18,8 @@ Module DT_Picker
         For Each f As Form In Application.OpenForms
             panel = If(f.Controls.Cast(Of Control)().FirstOrDefault(Function(c) c.Text = panelName), panel)
         Next
-        Dim picker As New MonthCalendar
-        picker.MaxSelectionCount = 1
+        Dim picker As New DateTimePicker
+        picker.Format = DateTimePickerFormat.Short
         picker.Location = New Point(0, top)
         picker.Size = New Size(width, height)
         panel.Controls.Add(picker)
@@ -27,11 +27,11 @@ Module DT_Picker
     End Function
 
     Public Sub DTPicker_SetDate(ByVal picker As IntPtr, ByVal datum As Date)
-        CType(Control.FromHandle(picker), MonthCalendar).SetDate(datum)
+        CType(Control.FromHandle(picker), DateTimePicker).Value = datum
     End Sub
 
     Public Function getDTP_Time(ByVal picker As IntPtr) As Date
-        Return CType(Control.FromHandle(picker), MonthCalendar).SelectionStart
+        Return CType(Control.FromHandle(picker), DateTimePicker).Value
     End Function
 
 End Module

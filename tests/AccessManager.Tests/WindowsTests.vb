@@ -103,9 +103,9 @@ Public Class WindowsTests
                 datex = #6/2/2021#
                 KX.Show()
                 Pump()
-                Dim picker = KX.Panel1.Controls.OfType(Of MonthCalendar)().Single()
-                Assert.Equal(#6/2/2021#, picker.SelectionStart)
-                picker.SetDate(#2/29/2024#)
+                Dim picker = KX.Panel1.Controls.OfType(Of DateTimePicker)().Single()
+                Assert.Equal(#6/2/2021#, picker.Value)
+                picker.Value = #2/29/2024#
                 KX.Button2.PerformClick()
             End Sub)
         Dim check As New Recordset
