@@ -83,6 +83,12 @@ Public Class MainWindowTests
         Run(Sub()
                 Dim f = OpenMainWindow(file)
                 SelectTable(f, "Kunden")
+                f.Button12.PerformClick()
+                ClickCell(f, 1, 0)
+                f.DataGrid1.ContextMenu.MenuItems(2).PerformClick()
+                Assert.True(f.Panel44.Visible)
+                Assert.Equal("Bernd", f.C1FlexGrid1(0, 1))
+                f.Button23.PerformClick()
                 f.Button14.PerformClick()
                 Assert.True(f.Panel44.Visible)
                 Assert.Equal({"Name", "Jahre", "Aktiv", "Seit"}, Enumerable.Range(0, 4).Select(Function(i) CStr(f.C1FlexGrid1(i, 0))).ToArray())
@@ -103,6 +109,11 @@ Public Class MainWindowTests
                 f.TextBox3.Text = "32"
                 f.Button6.PerformClick()
                 Assert.Equal("Anna|32", Rows("SELECT Name, Jahre FROM [Kunden] WHERE [Name] = 'Anna'").Single())
+                grid.CurrentCell = grid.Rows(0).Cells(1)
+                f.Button17.PerformClick()
+                Assert.Equal(3, f.ComboBox1.Items.Count)
+                f.ComboBox1.SelectedIndex = 2
+                Assert.Equal("Carla", f.C1FlexGrid1(0, 1))
             End Sub)
     End Sub
 
