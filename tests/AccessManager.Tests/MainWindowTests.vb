@@ -24,9 +24,7 @@ Public Class MainWindowTests
 
     <Fact>
     Public Sub TableViewFiltersEditsAddsAndDeletesRecords()
-        Dim file = MakeDatabase(NewFolder())
-        Run(Sub()
-                Dim f = OpenMainWindow(file)
+        RunMainWindow(Sub(f)
                 SelectTable(f, "Kunden")
                 f.Button12.PerformClick()
                 Assert.True(f.Panel22.Visible)
@@ -50,9 +48,7 @@ Public Class MainWindowTests
 
     <Fact>
     Public Sub FilterFindsWordsAndNumbersInAllFieldsOrOneAndSortsByTheClickedColumn()
-        Dim file = MakeDatabase(NewFolder())
-        Run(Sub()
-                Dim f = OpenMainWindow(file)
+        RunMainWindow(Sub(f)
                 SelectTable(f, "Kunden")
                 Dim count = Function(filter As String)
                                 f.TextBox4.Text = filter
@@ -79,9 +75,7 @@ Public Class MainWindowTests
 
     <Fact>
     Public Sub FormViewPagesThroughTheRecordsAndSavesAField()
-        Dim file = MakeDatabase(NewFolder())
-        Run(Sub()
-                Dim f = OpenMainWindow(file)
+        RunMainWindow(Sub(f)
                 SelectTable(f, "Kunden")
                 f.Button12.PerformClick()
                 ClickCell(f, 1, 0)
@@ -119,9 +113,7 @@ Public Class MainWindowTests
 
     <Fact>
     Public Sub PropertiesShowTypeAndSizesOfEachField()
-        Dim file = MakeDatabase(NewFolder())
-        Run(Sub()
-                Dim f = OpenMainWindow(file)
+        RunMainWindow(Sub(f)
                 SelectTable(f, "Kunden")
                 f.Button15.PerformClick()
                 Assert.Equal({"Name varchar 20 4", "Jahre int 4 4", "Aktiv bit 2 2", "Seit datetime 8 8"},
@@ -148,9 +140,7 @@ Public Class MainWindowTests
 
     <Fact>
     Public Sub AnnimationShowsThePanelOfTheViewAndLastviewReturnsToIt()
-        Dim file = MakeDatabase(NewFolder())
-        Run(Sub()
-                Dim f = OpenMainWindow(file)
+        RunMainWindow(Sub(f)
                 Dim panels = {f.Panel11, f.Panel22, Nothing, f.Panel44, f.Panel66, f.Panel77, f.Panel88, f.Panel99, f.Panel33}
                 For Each id In {0, 1, 3, 4, 5, 6, 7, 8}
                     Access_Manager.AccessManager.ID = id

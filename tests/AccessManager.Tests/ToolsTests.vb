@@ -12,9 +12,7 @@ Public Class ToolsTests
 
     <Fact>
     Public Sub QueriesAreSavedLoadedBuiltAndRun()
-        Dim file = MakeDatabase(NewFolder())
-        Run(Sub()
-                Dim f = OpenMainWindow(file)
+        RunMainWindow(Sub(f)
                 SelectTable(f, "Kunden")
                 f.Button13.PerformClick()
                 Assert.True(f.Panel77.Visible)
@@ -52,9 +50,7 @@ Public Class ToolsTests
 
     <Fact>
     Public Sub SearchAndReplaceChangesTheFirstMatchOfEachField()
-        Dim file = MakeDatabase(NewFolder())
-        Run(Sub()
-                Dim f = OpenMainWindow(file)
+        RunMainWindow(Sub(f)
                 SelectTable(f, "Kunden")
                 f.Button12.PerformClick()
                 f.MenuItem4.PerformClick()
@@ -86,9 +82,7 @@ Public Class ToolsTests
 
     <Fact>
     Public Sub LinkOpensMatchingRecordsAndPickListFillsTheEditBox()
-        Dim file = MakeDatabase(NewFolder())
-        Run(Sub()
-                Dim f = OpenMainWindow(file)
+        RunMainWindow(Sub(f)
                 Rows("INSERT INTO [Orte] VALUES ('Berlin')")
                 Rows("INSERT INTO [Orte] VALUES ('Bonn')")
                 SelectTable(f, "Kunden")
@@ -116,9 +110,7 @@ Public Class ToolsTests
 
     <Fact>
     Public Sub FieldsAndTablesAreAddedRenamedAndDeleted()
-        Dim file = MakeDatabase(NewFolder())
-        Run(Sub()
-                Dim f = OpenMainWindow(file)
+        RunMainWindow(Sub(f)
                 SelectTable(f, "Kunden")
                 f.Button12.PerformClick()
                 f.MenuItem33.PerformClick()
@@ -184,9 +176,7 @@ Public Class ToolsTests
 
     <Fact>
     Public Sub ClipboardCopiesAndPastesThroughTheHelpers()
-        Dim file = MakeDatabase(NewFolder())
-        Run(Sub()
-                Dim f = OpenMainWindow(file)
+        RunMainWindow(Sub(f)
                 SelectTable(f, "Kunden")
                 f.Button12.PerformClick()
                 ClickCell(f, 1, 0)

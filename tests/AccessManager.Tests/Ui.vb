@@ -131,6 +131,14 @@ Public Module Ui
     End Function
 
     ''' <summary>
+    ''' Runs work on the main window with a new database (MakeDatabase) opened.
+    ''' </summary>
+    Public Sub RunMainWindow(ByVal work As Action(Of Form1))
+        Dim file = MakeDatabase(NewFolder())
+        Run(Sub() work(OpenMainWindow(file)))
+    End Sub
+
+    ''' <summary>
     ''' Selects a table in the database window.
     ''' </summary>
     Public Sub SelectTable(ByVal f As Form1, ByVal name As String)
