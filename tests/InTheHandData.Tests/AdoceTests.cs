@@ -4,6 +4,7 @@ using System.ComponentModel;
 using System.Data;
 using System.IO;
 using System.Linq;
+using System.Windows.Forms;
 using InTheHand.Data.Adoce;
 using Xunit;
 
@@ -146,6 +147,7 @@ public class AdoceTests : IDisposable
         Exec("ALTER TABLE [Kunden Liste] RENAME Notiz TO Bemerkung", m_cn);
         Exec("ALTER TABLE [Kunden Liste] DROP Jahre", m_cn);
         Exec("ALTER TABLE [Kunden Liste] TO [Kunden]", m_cn);
+        Assert.ThrowsAny<Exception>(() => Exec("ALTER TABLE [Orte] RENAME  TO Leer", m_cn));
         Exec("Drop Table [Orte]", m_cn);
         var rs = Open("SELECT * FROM [Kunden]");
         Assert.Equal(new[] { "Name", "Aktiv", "Seit", "Bemerkung", "Stadt" }, rs.Fields.Cast<Field>().Select(f => f.Name));
@@ -193,6 +195,49 @@ public class AdoceTests : IDisposable
         Assert.Equal("Carla", columns["Name"].GetValue(list[2]));
         Assert.Equal(3, rs.AbsolutePosition);
         Assert.True(columns["Name"].IsReadOnly && list.IsReadOnly);
+    }
+
+    [Fact]
+    public void BoundGridFollowsDeleteAddNewAndClose()
+    {
+        using (var form = new Form())
+        {
+            var grid = new DataGrid();
+            form.Controls.Add(grid);
+            var rs = Open("SELECT * FROM [Kunden Liste]");
+            form.Show();
+            grid.DataSource = rs;
+            CurrencyManager cm = (CurrencyManager)form.BindingContext[rs];
+            grid.CurrentCell = new DataGridCell(2, 0);
+            rs.AbsolutePosition = 3;
+            rs.Delete();
+            cm.EndCurrentEdit();
+            Assert.Equal(1, cm.Position);
+            rs.AddNew();
+            rs.Fields["Name"].Value = "Dora";
+            rs.Update();
+            Assert.Equal(3, cm.Count);
+            Assert.Equal("Dora", grid[2, 0]);
+            rs.Close();
+            cm.EndCurrentEdit();
+            Assert.Equal(0, cm.Count);
+        }
+    }
+
+    [Fact]
+    public void RecordsetWhoseOpenFailedBindsEmptyAndTheNextOneShows()
+    {
+        using (var form = new Form())
+        {
+            var grid = new DataGrid();
+            form.Controls.Add(grid);
+            var rs = new Recordset();
+            Assert.ThrowsAny<Exception>(() => rs.Open("SELECT * FROM [Kunden Liste] WHERE [Name] = Anna", m_cn));
+            grid.DataSource = rs;
+            Assert.Equal(0, form.BindingContext[rs].Count);
+            grid.DataSource = Open("SELECT * FROM [Kunden Liste]");
+            Assert.Equal(31, grid[0, 1]);
+        }
     }
 
     [Fact]

@@ -15,9 +15,10 @@ namespace InTheHand.Data.Adoce
     /// The records of a table or query, with a cursor (AbsolutePosition, 1-based), or the
     /// execution of a statement. Records are held in memory; Update and Delete write the current
     /// record back to its table. Bound to a grid it is a read-only list whose rows are
-    /// FieldCollections, and reading a row's value through the binding moves the cursor there.
+    /// FieldCollections, and reading a row's value through the binding moves the cursor there;
+    /// the binding is told when records are opened, closed, added or deleted.
     /// </summary>
-    public class Recordset : ComObject, IList, ITypedList
+    public class Recordset : ComObject, IBindingList, ITypedList
     {
         internal sealed class Row
         {
@@ -27,6 +28,7 @@ namespace InTheHand.Data.Adoce
 
         private static readonly Regex CreateDatabase = new Regex(@"^\s*CREATE\s+DATABASE\s+'([^']*)'\s*$", RegexOptions.IgnoreCase);
         private static readonly Regex RenameTable = new Regex(@"^(\s*ALTER\s+TABLE\s+(\[[^\]]*\]|\S+)\s+)(TO\s)", RegexOptions.IgnoreCase);
+        private static readonly Regex SqliteRenameTable = new Regex(@"^ALTER\s+TABLE\s+(\[[^\]]*\]|\S+)\s+RENAME\s+TO\s", RegexOptions.IgnoreCase);
         private static readonly Regex OneTable = new Regex(@"^\s*SELECT\s.*?\sFROM\s+(\[(?<t>[^\]]+)\]|(?<t>\w+))(?<rest>.*)$", RegexOptions.IgnoreCase | RegexOptions.Singleline);
 
         private AdoceConnection m_connection;
@@ -63,6 +65,8 @@ namespace InTheHand.Data.Adoce
         {
             Close();
             Source = source;
+            Names = DeclaredTypes = new string[0];
+            Types = new Type[0];
             Match m = CreateDatabase.Match(source);
             if (connection == null)
             {
@@ -83,6 +87,7 @@ namespace InTheHand.Data.Adoce
             }
             else if (!sql.StartsWith("SELECT", StringComparison.OrdinalIgnoreCase))
             {
+                if (SqliteRenameTable.IsMatch(sql)) throw new SqliteException("Syntax error: " + sql);
                 using (var cmd = new SqliteCommand(RenameTable.Replace(sql, "$1RENAME $3"), connection.Sqlite))
                     cmd.ExecuteNonQuery();
                 return;
@@ -115,6 +120,7 @@ namespace InTheHand.Data.Adoce
                 }
             }
             m_state = 1;
+            Changed();
         }
 
         public void Close()
@@ -123,6 +129,7 @@ namespace InTheHand.Data.Adoce
             Rows.Clear();
             Position = 0;
             m_table = null;
+            Changed();
         }
 
         protected override void Dispose(bool disposing)
@@ -164,7 +171,9 @@ namespace InTheHand.Data.Adoce
                     cmd.CommandText = "UPDATE [" + m_table + "] SET " + String.Join(", ", Names.Select((c, i) => "[" + c + "] = @v" + i)) + Where(cmd, row);
                 cmd.ExecuteNonQuery();
             }
+            bool added = row.Original == null;
             row.Original = (object[])row.Values.Clone();
+            if (added) Changed();
         }
 
         /// <summary>
@@ -183,6 +192,7 @@ namespace InTheHand.Data.Adoce
             }
             Rows.RemoveAt(Position);
             if (Position >= Rows.Count && Position > 0) Position = Rows.Count - 1;
+            Changed();
         }
 
         private SqliteCommand Command()
@@ -236,6 +246,32 @@ namespace InTheHand.Data.Adoce
         void ICollection.CopyTo(Array array, int index) { foreach (object o in this) array.SetValue(o, index++); }
         object ICollection.SyncRoot { get { return this; } }
         bool ICollection.IsSynchronized { get { return false; } }
+
+        public event ListChangedEventHandler ListChanged;
+
+        /// <summary>
+        /// Tells the binding that the records changed, so that a grid shows them and keeps its
+        /// position inside them.
+        /// </summary>
+        private void Changed()
+        {
+            if (ListChanged != null) ListChanged(this, new ListChangedEventArgs(ListChangedType.Reset, -1));
+        }
+        bool IBindingList.AllowEdit { get { return false; } }
+        bool IBindingList.AllowNew { get { return false; } }
+        bool IBindingList.AllowRemove { get { return false; } }
+        bool IBindingList.SupportsChangeNotification { get { return true; } }
+        bool IBindingList.SupportsSearching { get { return false; } }
+        bool IBindingList.SupportsSorting { get { return false; } }
+        bool IBindingList.IsSorted { get { return false; } }
+        PropertyDescriptor IBindingList.SortProperty { get { return null; } }
+        ListSortDirection IBindingList.SortDirection { get { return ListSortDirection.Ascending; } }
+        object IBindingList.AddNew() { throw new NotSupportedException(); }
+        void IBindingList.ApplySort(PropertyDescriptor property, ListSortDirection direction) { throw new NotSupportedException(); }
+        int IBindingList.Find(PropertyDescriptor property, object key) { throw new NotSupportedException(); }
+        void IBindingList.RemoveSort() { throw new NotSupportedException(); }
+        void IBindingList.AddIndex(PropertyDescriptor property) { }
+        void IBindingList.RemoveIndex(PropertyDescriptor property) { }
 
         string ITypedList.GetListName(PropertyDescriptor[] listAccessors) { return Source; }
 
