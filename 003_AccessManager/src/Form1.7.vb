@@ -18,6 +18,7 @@ Partial Public Class Form1
             Exit Sub
         End If
 
+        If ID = 3 Then row = rs.AbsolutePosition
         ' Position on the chosen record first, so field 0 in the prompt belongs to the row about
         ' to be deleted.
         rs.AbsolutePosition = row

@@ -22,7 +22,7 @@ Module Module1
             Application.Exit()
         Else
             Dim frm As New Form1
-            frm.ShowDialog()
+            Application.Run(frm)
         End If
 
     End Sub

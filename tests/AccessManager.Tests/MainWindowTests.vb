@@ -112,6 +112,29 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
+    Public Sub FormViewDeletesTheRecordItShows()
+        RunMainWindow(Sub(f)
+                SelectTable(f, "Kunden")
+                f.Button12.PerformClick()
+                ClickCell(f, 0, 0)
+                f.Button23.PerformClick()
+                f.Button14.PerformClick()
+                f.Button8.PerformClick()
+                f.Button8.PerformClick()
+                Ui.Answer = DialogResult.Yes
+                f.MenuItem12.PerformClick()
+                Assert.Equal({"Anna", "Bernd"}, Rows("SELECT Name FROM [Kunden]"))
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub VgaSavesTheSettingsAndStartsTheResolutionSwitcher()
+        Dim file = MakeDatabase(NewFolder())
+        Run(Sub() OpenMainWindow(file).Button20.PerformClick())
+        Assert.Equal(file, System.IO.File.ReadAllLines(Path.Combine(Path.GetDirectoryName(GetType(Form1).Assembly.Location), "Access Manager.ini"))(0))
+    End Sub
+
+    <Fact>
     Public Sub PropertiesShowTypeAndSizesOfEachField()
         RunMainWindow(Sub(f)
                 SelectTable(f, "Kunden")
