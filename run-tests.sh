@@ -8,7 +8,7 @@ if [ -z "${DISPLAY:-}" ]; then exec xvfb-run -a -s "-screen 0 800x600x24" env TE
 if [ -n "${TESTS_XVFB:-}" ]; then openbox >/dev/null 2>&1 & sleep 1; fi
 dotnet build AccessManager.slnx -nologo -v q || exit 1
 runner="${NUGET_PACKAGES:-$HOME/.nuget/packages}/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe"
-export MONO_IOMAP=all
+export MONO_IOMAP=all FONTCONFIG_FILE="$PWD/stubs/tahoma.conf"
 passed=0; failed=0
 for dll in tests/*/bin/Debug/net48/*.Tests.dll; do
   xml="$(mktemp)"

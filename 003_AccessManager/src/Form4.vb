@@ -28,6 +28,8 @@ Public Class Form4
 
         Button13.BackColor = Color.Green
         Button13.ForeColor = Color.White
+        ' The menu takes its height from the client area here: the designer's area is set again.
+        Me.ClientSize = New Size(302, 270)
         initsprache()
     End Sub
     Sub initsprache()

@@ -71,6 +71,7 @@ Public Class msgboxX
 
         Label1.Text = CType(mbTitel, String)
         TextBox1.Text = CType(mbText, String)
+        Me.WindowState = FormWindowState.Maximized
     End Sub
 
     Private Sub msgboxX_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Resize

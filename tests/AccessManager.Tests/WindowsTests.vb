@@ -48,6 +48,7 @@ Public Class WindowsTests
                     Pump()
                 Next
                 Assert.Equal({"Name", "Jahre", "Aktiv", "Seit"}, f.ListBox1.Items.Cast(Of String)().ToArray())
+                Assert.True(f.Button13.Bottom <= f.ClientSize.Height, "help button below the window")
                 f.Button1.PerformClick()
                 f.Button4.PerformClick()
                 f.ListBox1.SelectedIndex = 1
@@ -84,11 +85,17 @@ Public Class WindowsTests
     End Sub
 
     <Fact>
-    Public Sub MessageWindowShowsTheTextAndReturnsOk()
+    Public Sub MessageWindowShowsTheTextReturnsOkAndComesUpMaximizedEveryTime()
         Dim result As Object = Nothing
-        Run(Sub() result = MsgBoxB("Ein Text", vbInformation, "Titel"))
-        Assert.Equal({"Titel|Ein Text"}, Shown.ToArray())
+        Dim closedAt As New List(Of Drawing.Point)
+        Run(Sub()
+                AddHandler mb.FormClosing, Sub() closedAt.Add(mb.Location)
+                MsgBoxB("Erster Text", vbInformation, "Erster")
+                result = MsgBoxB("Ein Text", vbInformation, "Titel")
+            End Sub)
+        Assert.Equal({"Erster|Erster Text", "Titel|Ein Text"}, Shown.ToArray())
         Assert.Equal(4, result)
+        Assert.Equal({Drawing.Point.Empty, Drawing.Point.Empty}, closedAt.ToArray())
     End Sub
 
     <Fact>
