@@ -43,7 +43,8 @@ Public Class msgboxX
 
     ''' <summary>
     ''' Runs on every activation, so the colours, icon and text are taken again from mbIcon, mbTitel
-    ''' and mbText. Any other mbIcon value keeps the earlier colours and image.
+    ''' and mbText. Any other mbIcon value keeps the earlier colours and image. The window is
+    ''' maximized again each time: Mono shows it un-maximized from its second showing on.
     ''' </summary>
     Private Sub msgboxX_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Activated
         Select Case mbIcon
