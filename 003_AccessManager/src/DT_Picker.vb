@@ -26,8 +26,13 @@ Module DT_Picker
         Return picker.Handle
     End Function
 
+    ''' <summary>
+    ''' Like the device's picker, a date outside the picker's range is not taken: it keeps the
+    ''' date it shows.
+    ''' </summary>
     Public Sub DTPicker_SetDate(ByVal picker As IntPtr, ByVal datum As Date)
-        CType(Control.FromHandle(picker), DateTimePicker).Value = datum
+        Dim p As DateTimePicker = CType(Control.FromHandle(picker), DateTimePicker)
+        If datum >= p.MinDate AndAlso datum <= p.MaxDate Then p.Value = datum
     End Sub
 
     Public Function getDTP_Time(ByVal picker As IntPtr) As Date

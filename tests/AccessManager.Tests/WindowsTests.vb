@@ -121,6 +121,20 @@ Public Class WindowsTests
     End Sub
 
     <Fact>
+    Public Sub CalendarFromTheMenuOpensOnTodayWhenNoDateWasPicked()
+        RunMainWindow(Sub(f)
+                datex = Nothing
+                f.MenuItem8.PerformClick()
+                Pump()
+                Dim calendar = Application.OpenForms.OfType(Of Kalender)().Single(Function(k) k.Visible)
+                Assert.Equal(Today, calendar.Panel1.Controls.OfType(Of DateTimePicker)().Single().Value.Date)
+                calendar.Button1.PerformClick()
+                Assert.False(calendar.Visible)
+                Assert.True(f.Visible)
+            End Sub)
+    End Sub
+
+    <Fact>
     Public Sub SetupPackageBesideTheExeIsHandedToTheShellAndNoWindowOpens()
         Dim cab = Path.Combine(ExeDir, "sqlce.ppc3.arm.CAB")
         File.WriteAllText(cab, "cab")
