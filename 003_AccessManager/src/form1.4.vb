@@ -297,6 +297,13 @@ Partial Public Class Form1
 
     tableStyle = New System.Windows.Forms.DataGridTableStyle
     tableStyle.GridColumnStyles.Clear()
+    ' The grid takes a new style of the same name only while it is bound, so rs is bound first.
+    DataGrid1.DataSource = rs
+    ' An edit box the grid closed while it was hidden stays shown, so its boxes are hidden here; the
+    ' scroll bars come back when the grid lays itself out.
+    For Each box As Control In DataGrid1.Controls
+      box.Visible = False
+    Next
     DataGrid1.TableStyles.Clear()
 
     tableStyle.MappingName = rs.Source

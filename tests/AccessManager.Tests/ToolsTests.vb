@@ -152,6 +152,24 @@ Public Class ToolsTests
     End Sub
 
     <Fact>
+    Public Sub TableOpenedAgainAfterAFieldRenameShowsTheNewFieldAndNoEarlierEditBox()
+        RunMainWindow(Sub(f)
+                SelectTable(f, "Kunden")
+                f.Button12.PerformClick()
+                ClickCell(f, 1, 1)
+                Ui.InputText = "Lebensjahre"
+                f.MenuItem30.PerformClick()
+                SelectTable(f, "Kunden")
+                f.Button12.PerformClick()
+                Assert.DoesNotContain(f.DataGrid1.Controls.OfType(Of TextBox)(), Function(b) b.Visible)
+                ClickCell(f, 1, 1)
+                Dim box = CType(f.DataGrid1.TableStyles(0).GridColumnStyles("Lebensjahre"), DataGridTextBoxColumn).TextBox
+                Assert.True(box.Visible)
+                Assert.Equal("45", box.Text)
+            End Sub)
+    End Sub
+
+    <Fact>
     Public Sub NewDatabaseGetsItsFileNameFromTheSaveDialogAndItsTableOpens()
         Dim folder = NewFolder()
         Dim file = MakeDatabase(folder)
@@ -229,6 +247,11 @@ Public Class ToolsTests
             Environment.SetEnvironmentVariable("BROWSER", Nothing)
         End Try
         Assert.Contains("Info...", Shown)
+        ' The links are opened by processes of their own, which may not have written yet.
+        For i = 1 To 100
+            If System.IO.File.Exists(opened) AndAlso System.IO.File.ReadAllLines(opened).Length = 2 Then Exit For
+            Threading.Thread.Sleep(100)
+        Next
         Assert.Equal({WebAddress, MailAddress}, System.IO.File.ReadAllLines(opened).OrderBy(Function(x) x.Length).ToArray())
         Assert.Equal(Device(file), System.IO.File.ReadAllLines(Path.Combine(ExeDir, "Access Manager.ini"))(0))
     End Sub
