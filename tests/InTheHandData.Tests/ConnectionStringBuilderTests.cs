@@ -36,6 +36,8 @@ public class ConnectionStringBuilderTests
         b.Provider = null;
         Assert.False(b.ContainsKey("data source"));
         Assert.Equal("", b.ConnectionString);
+        Assert.Equal("", b.DataSource);
+        Assert.Equal("", b.Provider);
     }
 
     [Fact]

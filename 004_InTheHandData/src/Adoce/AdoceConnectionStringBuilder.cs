@@ -5,13 +5,13 @@ namespace InTheHand.Data.Adoce
 {
     /// <summary>
     /// Typed access to the "data source" and "provider" keys; a null or empty value removes the key
-    /// instead of storing it, so it drops out of ConnectionString.
+    /// instead of storing it, so it drops out of ConnectionString, and a missing key reads as "".
     /// </summary>
     public class AdoceConnectionStringBuilder : DbConnectionStringBuilder
     {
         public string DataSource
         {
-            get { return this["data source"].ToString(); }
+            get { return Convert.ToString(this["data source"]); }
             set
             {
                 if (value == null || value == String.Empty) { this.Remove("data source"); return; }
@@ -20,7 +20,7 @@ namespace InTheHand.Data.Adoce
         }
         public string Provider
         {
-            get { return this["provider"].ToString(); }
+            get { return Convert.ToString(this["provider"]); }
             set
             {
                 if (value == null || value == String.Empty) { this.Remove("provider"); return; }

@@ -53,7 +53,8 @@ namespace InTheHand.Data.Common
             // no *nice* way to do this on CF at the moment, as all assemblies will not be listed in SystemState ...
             RegistryKey installedAsms = Registry.LocalMachine.OpenSubKey(@"SOFTWARE\Microsoft\.NetCompactFramework\Installer\Assemblies\Global");
             ArrayList names = new ArrayList();
-            foreach (string name in installedAsms.GetValueNames())
+            // With no installed assemblies the key is missing; only the app directory is searched.
+            foreach (string name in installedAsms == null ? new string[0] : installedAsms.GetValueNames())
             {
                 // Only names containing ".Data" are considered; core System.Data assemblies and
                 // those with the listed version strings are skipped.
@@ -75,7 +76,7 @@ namespace InTheHand.Data.Common
             // now search the local app directory for "data" assemblies not in the registry ...
             string appPath = Path.GetDirectoryName(new Uri(Assembly.GetCallingAssembly().GetName().CodeBase).LocalPath);
             // Files in the app folder matching "*.Data*.dll" are added unless the path contains
-            // "v2"; an assembly found both here and in the registry is loaded twice.
+            // "v2"; an assembly found both here and in the registry is registered once.
             foreach (string sFile in Directory.GetFiles(appPath, "*.Data*.dll"))
             {
                 if (sFile.IndexOf("v2") == -1)
@@ -89,10 +90,18 @@ namespace InTheHand.Data.Common
                 DbProviderSupportedClasses dbProviderClass = new DbProviderSupportedClasses();
                 ProviderInfo info = new ProviderInfo();
 
-                // A load or type-load failure here propagates, making the whole type fail to
-                // initialize.
-                Assembly asm = Assembly.LoadFrom(name);
-                Type[] types = asm.GetTypes();
+                // A file that fails to load, or whose types fail to load, is skipped.
+                Assembly asm;
+                Type[] types;
+                try
+                {
+                    asm = Assembly.LoadFrom(name);
+                    types = asm.GetTypes();
+                }
+                catch (Exception)
+                {
+                    continue;
+                }
                 foreach (Type t in types)
                 {
                     // The first matching interface wins per type, and a later type with the same
@@ -143,9 +152,9 @@ namespace InTheHand.Data.Common
                     info.Name = asmName;
                     info.InvariantName = asmName;
                     info.AssemblyQualifiedName = asm.FullName;
-                    // Keyed by simple assembly name; a second assembly with the same name throws
-                    // ArgumentException.
-                    m_factories.Add(asmName, info);
+                    // Keyed by simple assembly name; the first assembly with that name is kept.
+                    if (!m_factories.ContainsKey(asmName))
+                        m_factories.Add(asmName, info);
                 }
             }
         }
@@ -154,8 +163,8 @@ namespace InTheHand.Data.Common
         #region GetFactory
         public static DbProviderFactory GetFactory (string providerInvariantName)
         {
-            // An unknown name returns null from the Hashtable and the unboxing cast throws
-            // NullReferenceException.
+            if (!m_factories.ContainsKey(providerInvariantName))
+                throw new ArgumentException("No provider is registered under this name: " + providerInvariantName, "providerInvariantName");
             return new DbProviderFactory((ProviderInfo) m_factories[providerInvariantName]);
         }
         public static DbProviderFactory GetFactory (DataRow dr) 

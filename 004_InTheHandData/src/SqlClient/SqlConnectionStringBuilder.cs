@@ -10,9 +10,8 @@ namespace InTheHand.Data.SqlClient
     {
         public string InitialCatalog
         {
-            // Reading a key that was never set or was cleared throws NullReferenceException, since
-            // the indexer returns null.
-            get { return this["database"].ToString(); }
+            // A key that was never set or was cleared reads as an empty string.
+            get { return Convert.ToString(this["database"]); }
             set
             {
                 if (value == null || value == String.Empty) { this.Remove("database"); return; }
@@ -21,7 +20,7 @@ namespace InTheHand.Data.SqlClient
         }
         public string Password
         {
-            get { return this["pwd"].ToString(); }
+            get { return Convert.ToString(this["pwd"]); }
             set
             {
                 if (value == null || value == String.Empty) { this.Remove("pwd"); return; }
@@ -30,7 +29,7 @@ namespace InTheHand.Data.SqlClient
         }
         public string DataSource
         {
-            get { return this["server"].ToString(); }
+            get { return Convert.ToString(this["server"]); }
             set
             {
                 if (value == null || value == String.Empty) { this.Remove("server"); return; }
@@ -39,7 +38,7 @@ namespace InTheHand.Data.SqlClient
         }
         public string UserID
         {
-            get { return this["user id"].ToString(); }
+            get { return Convert.ToString(this["user id"]); }
             set
             {
                 if (value == null || value == String.Empty) { this.Remove("user id"); return; }

@@ -15,7 +15,7 @@ namespace InTheHand.Data.SqlServerCe
         /// </summary>
         public string DataSource
         {
-            get { return this["data source"].ToString(); }
+            get { return Convert.ToString(this["data source"]); }
             set { this["data source"] = value; }
         }
         public bool EncryptDatabase
@@ -37,7 +37,7 @@ namespace InTheHand.Data.SqlServerCe
         }
         public string Password
         {
-            get { return this["password"].ToString(); }
+            get { return Convert.ToString(this["password"]); }
             set { 
                 if (value == null || value == String.Empty) { this.Remove("password"); return; }
                 // Passwords are limited to 40 characters; longer values throw before anything is
@@ -53,7 +53,7 @@ namespace InTheHand.Data.SqlServerCe
         }
         public string TempFileDirectory
         {
-            get { return this["temp file directory"].ToString(); }
+            get { return Convert.ToString(this["temp file directory"]); }
             set
             {
                 if (value == null || value == String.Empty) { this.Remove("temp file directory"); return; }
