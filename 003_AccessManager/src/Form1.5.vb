@@ -26,9 +26,10 @@ Partial Public Class Form1
         Me.Refresh()
         mouse(11)
                
-        rs = New Recordset
         If rs.State Then rs.Close()
+        rs = New Recordset
         Dim FType, DefSize, isnumber, isplittet, filters, filter2, filter3, typetest, wert1, wert2, wert3, textflag, numflag
+        Err.Clear()
         ' Any value but "-1" is run as the query text, and the table and filter are then ignored.
         If abfrage <> "-1" Then 'Abfrage angeklickt
             rs.Open(abfrage, cn, LockType.Optimistic)
@@ -91,9 +92,9 @@ Partial Public Class Form1
                         ' as a comparison.
                         If typetest = "=" Or typetest = ">" Or typetest = "<" Then filters = 2
 
-                        ' A field is skipped unless its defined size is greater than the filter
-                        ' length. A 4-character filter skips a field of size 4.
-                        If Len(filterx) < DefSize Then
+                        ' A field is skipped when the filter is longer than its defined size. A
+                        ' 4-character filter takes a field of size 4 and skips one of size 3.
+                        If Len(filterx) <= DefSize Then
 
                             Select Case filters
 
@@ -124,6 +125,8 @@ Partial Public Class Form1
                     Next
 
                     If rs.State Then rs.Close()
+                    ' A filter longer than every field matches no record.
+                    If filter3 = "" Then filter3 = "1 = 0 OR "
                     ' Each term ends in " OR ", so the last 4 characters are cut off.
                     filter3 = Mid(filter3, 1, Len(filter3) - 4) ' rechts letztes OR entfernen
                     filter3 = Trim(filter3)
@@ -174,6 +177,8 @@ Partial Public Class Form1
 
 
         End If
+        ' A filter or query that the database refuses is reported; the view shows no records.
+        If Err.Number <> 0 Then MsgBox(Err.Description, 48, Label2.Text)
 
 
         If Sprache = 0 Then Label7.Text = "DS " & rs.AbsolutePosition & "|" & rs.Count
@@ -415,6 +420,8 @@ Partial Public Class Form1
         End If
 
         If RadioButton3.Checked = True Then
+            ' With no file chosen in the list, nothing is opened.
+            If ListView1.SelectedIndices.Count = 0 Then Exit Sub
 
             Panel11.Visible = False
             Panel00.Visible = True

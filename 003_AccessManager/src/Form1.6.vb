@@ -14,18 +14,21 @@ Partial Public Class Form1
             ' Moves the recordset to the grid's current row so the edit lands on that record.
             rs.AbsolutePosition = row
             If Not col = -1 Then
+                ' A value the field cannot take is reported, and the text stays for a correction.
+                On Error Resume Next
                 Dim leng = rs.Fields.Item(col).DefinedSize
                 Select Case rs.Fields.Item(col).Type
 
-                    Case DbType.Boolean
+                    Case DbType.Boolean, DbType.DateTime, DbType.Double, DbType.Int16, DbType.Int32, DbType.Int64
                         rs.Fields.Item(col).Value = TextBox2.Text
                     Case Else
                         ' Text is cut to the field's DefinedSize, so a 10-character field given
-                        ' "Hello World!" stores "Hello Worl". Boolean fields get the text as it
-                        ' is.
+                        ' "Hello World!" stores "Hello Worl". Boolean, date and number fields,
+                        ' whose DefinedSize is their byte size, get the text as it is.
                         rs.Fields.Item(col).Value = Mid(TextBox2.Text, 1, leng)
                 End Select
                 rs.Update()
+                If Err.Number <> 0 Then MsgBox(Err.Description, 48, Label2.Text) : Exit Sub
             End If
             ' The soft input panel is only used when tast is set.
             If tast = True Then InputPanel1.Enabled = False
@@ -81,8 +84,8 @@ Partial Public Class Form1
         ComboBox5.Items.Clear()
         ' "*" is always the first entry, and it is preselected below.
         ComboBox5.Items.Add("*")
+        If Not rs4 Is Nothing AndAlso Not rs4.State = 0 Then rs4.Close()
         rs4 = New Recordset
-        If Not rs4.State = 0 Then rs4.Close()
         ' Brackets around the table name allow names that contain spaces.
         rs4.Open("SELECT * FROM [" & tab & "]", cn, 3)
         For Each f As Field In rs4.Fields
@@ -134,9 +137,14 @@ Partial Public Class Form1
         ' In the form view each grid row is one field, so the row number is also the field index.
         row = C1FlexGrid1.Row
 
-        Dim leng = rs.Fields.Item(col).DefinedSize
+        Dim leng = rs.Fields.Item(row).DefinedSize
+        ' Only text fields are cut to their size; that of a number or a date is its byte size.
+        If rs.Fields.Item(row).Type <> DbType.StringFixedLength Then leng = Len(TextBox3.Text)
+        ' A value the field cannot take is reported, and the text stays for a correction.
+        On Error Resume Next
         rs.Fields.Item(row).Value = Mid(TextBox3.Text, 1, leng)
         rs.Update()
+        If Err.Number <> 0 Then MsgBox(Err.Description, 48, Label2.Text) : Exit Sub
         ' Column 1 of the grid holds the field values.
         C1FlexGrid1(row, 1) = TextBox3.Text
         If tast = True Then InputPanel1.Enabled = False
@@ -157,8 +165,9 @@ Partial Public Class Form1
         ' The input box offers 1 as its default.
         If Sprache = 0 Then x = InputBox("Sprung zum Datensatz...", "Eingabe...", 1)
         If Sprache = 1 Then x = InputBox("Jump to a record...", "Input...", 1)
-        If Char.IsNumber(x) = False Then Exit Sub
+        If IsNumeric(x) = False Then Exit Sub
         If x = "" Then Exit Sub
+        If x < 1 Or x > rs.Count Then Exit Sub
         showFields(x)
     End Sub
 
@@ -262,7 +271,7 @@ Partial Public Class Form1
         ' Positions on the current row before reading the selected field's name and value.
         rs.AbsolutePosition = row
         TextBox9.Text = rs.Fields.Item(col).Name
-        TextBox10.Text = rs.Fields.Item(col).Value
+        TextBox10.Text = rs.Fields.Item(col).Value & ""
         ID = 7
         Annimation()
     End Sub
@@ -370,6 +379,7 @@ Partial Public Class Form1
         Dim dt As DataSet = New DataSet()
 
         dac.Fill(dt, tabelle)
+        conn.Close()
         ' The field in the current grid row supplies both the value and the displayed text.
         ComboBox1.ValueMember = rs.Fields(C1FlexGrid1.Row).Name.ToString
         ComboBox1.DisplayMember = rs.Fields(C1FlexGrid1.Row).Name.ToString
@@ -392,8 +402,12 @@ Partial Public Class Form1
 
     Private Sub C1FlexGrid1_AfterEdit1(ByVal sender As Object, ByVal e As C1.Win.C1FlexGrid.RowColEventArgs) Handles C1FlexGrid1.AfterEdit
         row = C1FlexGrid1.Row
-        ' The grid row picks the field and column 1 supplies its new value.
+        ' The grid row picks the field and column 1 supplies its new value; one the field cannot
+        ' take is reported.
+        On Error Resume Next
         rs.Fields(row).Value = C1FlexGrid1(row, 1)
+        rs.Update()
+        If Err.Number <> 0 Then MsgBox(Err.Description, 48, Label2.Text)
         If tast = True Then InputPanel1.Enabled = False
     End Sub
 

@@ -9,7 +9,7 @@ Partial Public Class Form1
 
     '******************************************************************************************************
     Private Sub MenuItem12_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem12.Click
-        ' Errors on any line are skipped, so a failed Delete still runs the refresh steps below.
+        ' Errors on any line are skipped; a failed Delete is reported and the view stays as it is.
         On Error Resume Next
         '24.11.04
         If ID = 1 Or ID = 3 Then
@@ -42,8 +42,10 @@ Partial Public Class Form1
 
         ' Delete acts on the current record, so the position is set to row again immediately
         ' before it.
+        Err.Clear()
         rs.AbsolutePosition = row
         rs.Delete()
+        If Err.Number <> 0 Then MsgBox(Err.Description, 48, MenuItem12.Text & "...") : Exit Sub
 
         '******
         If ID = 1 Then
@@ -62,11 +64,12 @@ Partial Public Class Form1
             If AA = 1 Then
                 AA = 1
             End If
-            If AA = rs.Count - 1 Then
-                AA = AA - 1
+            ' The record after the deleted one takes its place; after the last, the new last shows.
+            If row > rs.Count Then
+                row = rs.Count
             End If
-            rs.AbsolutePosition = AA
-            showFields(AA)
+            rs.AbsolutePosition = row
+            showFields(row)
         End If
         '******
 
@@ -131,10 +134,11 @@ Partial Public Class Form1
     Public Sub lastview()
         ' IDY is reset to -1 below, so a second call does nothing until view 6 or 8 is entered
         ' again.
-        If (IDY = 6 Or IDY = 8) AndAlso (IDX = 1 Or IDX = 3) Then
+        ' With no table selected in ListView2, as after the list was built anew, the database
+        ' window stays.
+        If (IDY = 6 Or IDY = 8) AndAlso (IDX = 1 Or IDX = 3) AndAlso ListView2.SelectedIndices.Count > 0 Then
             ID = IDX
             IDY = -1
-            ' An item must be selected in ListView2. Errors are not suppressed here.
             Dim mem As Object = ListView2.SelectedIndices(0)
             filterx = TextBox4.Text
             If ID = 1 Then openTable(ListView2.Items(mem).Text, filterx)
@@ -200,14 +204,14 @@ Partial Public Class Form1
         createQuery()
 
         rs3 = New Recordset
-        ' LIKE '%name%' matches any name containing the input, so saving "abc" also matches
-        ' "xabcx". Quotes are doubled for the SQL literal.
-        rs3.Open("SELECT * FROM [QueryNet] WHERE [Name] LIKE '%" & _
-                 Replace(stra, "'", "''") & "%'", cn, LockType.Optimistic)
+        ' Only a query of exactly this name matches, so saving "abc" leaves "xabcx" as it is.
+        ' Quotes are doubled for the SQL literal.
+        rs3.Open("SELECT * FROM [QueryNet] WHERE [Name] = '" & _
+                 Replace(stra, "'", "''") & "'", cn, LockType.Optimistic)
 
         Dim Z As Object = rs3.Count
-        ' A new row is added only when nothing matched. Otherwise the record the cursor is on
-        ' after Open is overwritten.
+        ' A new row is added only when nothing matched. Otherwise the query of that name is
+        ' overwritten.
         If Z = 0 Then rs3.AddNew()
         rs3.Fields("Name").Value = stra
         rs3.Fields("Tabelle").Value = tabelle
@@ -310,6 +314,7 @@ Partial Public Class Form1
             ' to position 1.
             Dim aa As Object = DataGrid1.CurrentRowIndex + 1
             Dim Z As Object = DataGrid1.VisibleColumnCount + 1
+            If Z > rs.Fields.Count Then Z = rs.Fields.Count
             Dim s As Object = ""
             Dim i As Integer
             rs.AbsolutePosition = aa
@@ -317,7 +322,7 @@ Partial Public Class Form1
             For i = 1 To Z
                 s &= rs.Fields(i - 1).ToString
                 ' Fields are tab-separated with no trailing tab. With 3 visible columns, fields 0
-                ' to 3 are joined with 3 tabs.
+                ' to 3 are joined with 3 tabs; with all columns visible, all fields.
                 If i < Z Then s &= Chr(9)
             Next i
             Copyx = s
@@ -426,10 +431,12 @@ Partial Public Class Form1
 
         ' This fresh connection is used only for the drop and closed right after. oeffnen reopens
         ' the file.
+        Err.Clear()
         cn = New AdoceConnection
         cn.Open(dropfile)
         rs = New Recordset
         rs.Open("Drop Table [" & tabelle & "]", cn)
+        If Err.Number <> 0 Then MsgBox(Err.Description, 48, MenuItem21.Text & "...")
         rs.Close()
         cn.Close()
         mouse(0)

@@ -43,6 +43,8 @@ Partial Public Class Form1
             ProgressBar1.Value = ii
             For feldNr = 0 To felder
                 wert = rs.Fields(feldNr).Value
+                ' A value that cannot be searched, such as a null, leaves x at 0 and the field as it is.
+                x = 0
                 ' Both sides are lowercased, so the match ignores case, but the replacement text
                 ' goes in exactly as typed.
                 x = InStr(LCase(wert), LCase(TextBox6.Text))
@@ -158,6 +160,7 @@ finish:
         rsTables.Dispose()
         cn.Dispose()
 
+        Err.Clear()
         cn = New AdoceConnection
         cn.Open(dropfile)
 
@@ -165,6 +168,7 @@ finish:
         ' The ALTER statement is executed through Recordset.Open on the new connection. oeffnen
         ' then reloads the view.
         rs.Open("ALTER TABLE [" & tabelle & "] TO [" & x & "]", cn)
+        If Err.Number <> 0 Then MsgBox(Err.Description, 48, MenuItem29.Text & "...")
 
 
         If tast Then
@@ -244,7 +248,9 @@ finish:
         cn.Open(dropfile)
 
         rs = New Recordset
-        rs.Open("ALTER TABLE [" & tabelle & "] RENAME " & feldName & " TO " & x, cn)
+        Err.Clear()
+        rs.Open("ALTER TABLE [" & tabelle & "] RENAME [" & feldName & "] TO [" & x & "]", cn)
+        If Err.Number <> 0 Then MsgBox(Err.Description, 48, MenuItem30.Text & "...")
 
         If rs.State Then
             rs.Close()
@@ -332,7 +338,9 @@ finish:
         cn.Open(dropfile)
 
         rs = New Recordset
-        rs.Open("ALTER TABLE [" & tabelle & "] DROP " & feldName, cn)
+        Err.Clear()
+        rs.Open("ALTER TABLE [" & tabelle & "] DROP [" & feldName & "]", cn)
+        If Err.Number <> 0 Then MsgBox(Err.Description, 48, MenuItem32.Text & "...")
 
         If rs.State Then
             rs.Close()
@@ -418,10 +426,10 @@ finish:
         ComboBox3.Items.Clear()
         ' The chosen table is opened only to list its field names in ComboBox3, so that a filter
         ' column can be picked.
-        rs4 = New Recordset
         If rs4.State Then
             rs4.Close()
         End If
+        rs4 = New Recordset
         rs4.Open("SELECT * FROM [" & tb & "]", cn, LockType.Optimistic)
         Dim fld As Field
         Dim sName As Object

@@ -75,12 +75,15 @@ Partial Public Class Form1
 
         ' cn was disposed above, so a new connection is opened on dropfile just for the ALTER
         ' TABLE.
+        Err.Clear()
         cn = New AdoceConnection
         cn.Open(dropfile)
         rs = New Recordset
 
 
         rs.Open("ALTER TABLE [" + tabelle + "] ADD " & stbx & ComboBox4.SelectedItem, cn)
+        ' A field the database refuses is reported, and the panel stays open for another name.
+        If Err.Number <> 0 Then mouse(0) : MsgBox(Err.Description, 48, Button33.Text) : Exit Sub
 
 
         If rs.State <> 0 Then rs.Close()
@@ -191,8 +194,8 @@ Partial Public Class Form1
         ComboBox5.Items.Add("*")
 
 
-        rs4 = New Recordset
         If rs4.State <> 0 Then rs4.Close()
+        rs4 = New Recordset
         rs4.Open("SELECT * FROM [" & it & "]", cn, LockType.Optimistic)
 
         For Each fld As Field In rs4.Fields
@@ -223,8 +226,8 @@ Partial Public Class Form1
 
         ComboBox6.Items.Clear()
 
-        rs4 = New Recordset
         If rs4.State <> 0 Then rs4.Close()
+        rs4 = New Recordset
         rs4.Open("SELECT * FROM [" & itab2 & "]", cn, LockType.Optimistic)
 
 
@@ -275,9 +278,9 @@ Partial Public Class Form1
 
         ComboBox8.Items.Clear()
 
-        rs4 = New Recordset
         If rs4.State <> 0 Then rs4.Close()
-        rs4.Open("SELECT " & a & " FROM [" & itab2 & "]", cn, LockType.Optimistic)
+        rs4 = New Recordset
+        rs4.Open("SELECT [" & a & "] FROM [" & itab2 & "]", cn, LockType.Optimistic)
 
         Dim c As Object
         Dim d As Object

@@ -68,8 +68,8 @@ Public Class Form4
         ' the text is still loaded from TEX5.
         On Error Resume Next
         ListBox1.Items.Clear()
-        rs3 = New InTheHand.Data.Adoce.Recordset
         rs3.Close()
+        rs3 = New InTheHand.Data.Adoce.Recordset
         ' The whole table is opened only to read its column names. The list shows the fields in
         ' the table's column order.
         rs3.Open("SELECT * FROM [" & tabelle & "]", cn, LockType.Optimistic)

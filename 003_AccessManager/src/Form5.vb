@@ -25,7 +25,7 @@ Public Class Form5
         ListView1.Width = Me.Width - ListView1.Left * 2
         ListView1.Height = Me.Height - ListView1.Top - 4
 
-        Button5.Top = Me.Height - 4
+        Button5.Top = Me.Height - Button5.Height - 4
 
         TextBox1.Width = Me.Width - TextBox1.Left - 4
         TextBox2.Width = Me.Width - TextBox2.Left - 4
@@ -104,6 +104,7 @@ Public Class Form5
                         MsgBox("Table: '" & TextBox2.Text & "' exist, Please choice another tablename", 64, "Table...")
                     End If
 
+                    rsTables.Close()
                     Exit Sub
                 End If
             End If
@@ -402,16 +403,16 @@ Public Class Form5
             ftype = Me.ListView1.Items(x).SubItems(1).Text
 
             ' Builds the column list in list order; for items "Name text" and "Age int" it gives
-            ' "Name text,Age int", with no comma after the last.
-            sql1 = sql1 & field & " " & ftype
+            ' "[Name] text,[Age] int", with no comma after the last.
+            sql1 = sql1 & "[" & field & "] " & ftype
             If x < ende Then sql1 = sql1 & ","
 
         Next x
 
         Err.Clear()
 
-        ' Only the table name is put in brackets; field names and types go in exactly as they
-        ' appear in the list.
+        ' The table and field names are put in brackets, so they may hold spaces or keywords; the
+        ' types go in exactly as they appear in the list.
         sql = "create table [" & TextBox2.Text & "] (" & sql1 & ")"
         cn = New AdoceConnection
         cn.Open(dropfile)
@@ -422,6 +423,8 @@ Public Class Form5
 
         mouse(0)
 
+        ' A table that could not be created is reported; the form stays open for another try.
+        If Err.Number <> 0 Then MsgBox(Err.Description, 48, Me.Text) : oeffnen() : Exit Sub
         ' The form is hidden before oeffnen runs.
         Me.Hide()
         oeffnen()

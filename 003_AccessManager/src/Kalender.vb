@@ -78,6 +78,8 @@ Public Class Kalender
         Dim DTP_TIME As Date
         ' Only the short date is kept, so any time part from the picker is dropped.
         DTP_TIME = CDate(FormatDateTime(CDate(DT_Picker.getDTP_Time(pStartDate_hWnd)), DateFormat.ShortDate))
+        ' A picker value that cannot be read as a date keeps the calendar open and stores nothing.
+        If Err.Number <> 0 Then Exit Sub
         hide()
         ' datex is kept so that the next activation opens the picker at this date.
         AccessManager.datex = DTP_TIME
@@ -96,6 +98,7 @@ Public Class Kalender
 
         rs.Fields(col).Value = hdr
         rs.Update()
+        If Err.Number <> 0 Then MsgBox(Err.Description, 48, Label1.Text) : Exit Sub
         ' ID 1 and 3 decide which editor mirrors the value; ID 3 also writes it to row 1 of the
         ' grid.
         If AccessManager.ID = 1 Then

@@ -58,8 +58,8 @@ Module MainModule
         x = RegEdit.GetRegKeyX(RegEdit.HKEY_CURRENT_USER, _
                   "Software\Telvotra\CDB", "CDB") 'Lesen
         RegEdit.SetRegValue(RegEdit.HKEY_CURRENT_USER, _
-                "Software\Telvotra\CDB", "CDB", "", RegEdit.REG_BINARY, _
-                RegEdit.REG_OPTION_NON_VOLATILE)
+                "Software\Telvotra\CDB", "CDB", "", RegEdit.REG_OPTION_NON_VOLATILE, _
+                RegEdit.REG_BINARY)
 
 
         Return x

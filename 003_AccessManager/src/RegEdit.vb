@@ -13,9 +13,9 @@ Module RegEdit
     ''' every data type is marshalled the way that call needs.
     ''' </summary>
     Public Declare Function RegQueryValueExinteger Lib "Coredll" Alias "RegQueryValueExW" (ByVal hkey As Integer, ByVal lpValueName As String, ByVal lpReserved As Integer, ByVal lpType As Integer, ByRef lpData As Integer, ByVal lpcbData As Integer) As Integer
-    Public Declare Function RegQueryValueExLong Lib "Coredll" Alias "RegQueryValueExW" (ByVal hkey As Integer, ByVal lpValueName As String, ByVal lpReserved As Integer, ByVal lpType As Integer, ByRef lpData As Integer, ByVal lpcbData As Integer) As Integer
+    Public Declare Function RegQueryValueExLong Lib "Coredll" Alias "RegQueryValueExW" (ByVal hkey As Integer, ByVal lpValueName As String, ByVal lpReserved As Integer, ByRef lpType As Integer, ByRef lpData As Integer, ByRef lpcbData As Integer) As Integer
     Public Declare Function RegSetValueExLong Lib "Coredll" Alias "RegSetValueExW" (ByVal hkey As Integer, ByVal lpValueName As String, ByVal Reserved As Integer, ByVal dwType As Integer, ByVal lpValue As Integer, ByVal cbData As Integer) As Integer
-    Public Declare Function RegQueryValueExString Lib "Coredll" Alias "RegQueryValueExW" (ByVal hkey As Integer, ByVal lpValueName As String, ByVal lpReserved As Integer, ByVal lpType As Integer, ByRef lpData As String, ByVal lpcbData As Integer) As Integer
+    Public Declare Function RegQueryValueExString Lib "Coredll" Alias "RegQueryValueExW" (ByVal hkey As Integer, ByVal lpValueName As String, ByVal lpReserved As Integer, ByRef lpType As Integer, ByRef lpData As String, ByRef lpcbData As Integer) As Integer
     Public Declare Function RegSetValueExinteger Lib "Coredll" Alias "RegSetValueExW" (ByVal hkey As Integer, ByVal lpValueName As String, ByVal Reserved As Integer, ByVal dwType As Integer, ByRef lpValue As Integer, ByVal cbData As Integer) As Integer
     Public Declare Function RegSetValueExString Lib "Coredll" Alias "RegSetValueExW" (ByVal hkey As Integer, ByVal lpValueName As String, ByVal Reserved As Integer, ByVal dwType As Integer, ByVal lpValue As String, ByVal cbData As Integer) As Integer
     Public Declare Function RegEnumKeyEx Lib "Coredll" Alias "RegEnumKeyExW" (ByVal hkey As Integer, ByVal dwIndex As Integer, ByVal lpName As String, ByVal lpcbName As Integer, ByVal lpReserved As Integer, ByVal lpClass As String, ByVal lpcbClass As Integer, ByVal lpftLastWriteTime As Integer) As Integer
@@ -106,7 +106,8 @@ Module RegEdit
 
         Select Case lType
             Case REG_SZ
-                sBuffer = String.Empty
+                ' The buffer must hold the cch bytes the first call asked for.
+                sBuffer = Space(cch)
                 lrc = RegQueryValueExString(lhKey, szValueName, 0&, lType, sBuffer, cch)
                 MsgBox(sBuffer)
                 If lrc = ERROR_NONE Then
@@ -125,6 +126,7 @@ Module RegEdit
             Case Else
                 lrc = -1
         End Select
+        QueryValueEx = lrc
     End Function
     ''' <summary>
     ''' The lType argument decides how vValue is converted and how many bytes are written.

@@ -165,7 +165,8 @@ Public Class TreeList
         Dim exists As Object
         Dim PathInfo As String
         exists = System.IO.Directory.Exists(pathx)
-        If exists = False Then Exit Sub
+        ' A folder that no longer exists has no subfolders to list.
+        If exists = False Then maxx = 0 : Exit Sub
         Dim z As Object
         Dim dirInfo() As String
         dirInfo = System.IO.Directory.GetDirectories(pathx, "*.*")
@@ -300,9 +301,9 @@ Public Class TreeList
             oeffnen()
         End If
         If opensave = 2 Then
-            ' In save mode, a name without the cdb extension gets ".cdb" appended, so "data"
-            ' becomes "data.cdb".
-            If datei3(dropfile) <> "cdb" Then
+            ' In save mode, a name without the cdb extension (in any case) gets ".cdb" appended, so
+            ' "data" becomes "data.cdb" and "data.CDB" stays.
+            If LCase(datei3(dropfile)) <> "cdb" Then
                 dropfile = dropfile & ".cdb"
             End If
             TEX6.Text = dropfile

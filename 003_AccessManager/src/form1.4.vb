@@ -141,7 +141,6 @@ Partial Public Class Form1
     End If
     Refresh()
     mouse(11)
-    rs = New Recordset
 
     DataGrid1.DataSource = Nothing
 
@@ -149,6 +148,8 @@ Partial Public Class Form1
     Refresh()
     x2 = ""
     If rs.State <> 0 Then rs.Close()
+    rs = New Recordset
+    Err.Clear()
 
     ' Any value other than "-1" is run as a query, and TableName and filterx are not used.
     If abfrage <> "-1" Then
@@ -211,7 +212,7 @@ Partial Public Class Form1
             If x3 = "=" Or x3 = ">" Or x3 = "<" Then fild = 2
 
             ' sollte für die größe passen d.h. die zahlen 25 sollten nur in felder gehen mit min. 2 zeichen lang!!!
-            If Len(filterx) < fi3 Then
+            If Len(filterx) <= fi3 Then
               Select Case fild
                 Case 1, 3
                   newfilter = filterx
@@ -231,6 +232,8 @@ Partial Public Class Form1
 
 
           If rs.State <> 0 Then rs.Close()
+          ' A filter longer than every field matches no record.
+          If nf = "" Then nf = "1 = 0 OR "
           ' ENTFERNE AUSLADEZEICHEN (1=E, 2=E, oder)
           nf = Mid(nf, 1, Len(nf) - 4)
           nf = Trim(nf)
@@ -280,10 +283,13 @@ Partial Public Class Form1
 
 
         If rs.State <> 0 Then rs.Close()
+        Err.Clear()
         ' x2 comes after the WHERE clause, so a chosen sort applies to the filtered result too.
         rs.Open("SELECT * FROM [" & TableName & "]" & " WHERE " & nf & x2, cn, LockType.Optimistic)
       End If
     End If
+    ' A filter or query that the database refuses is reported; the view shows no records.
+    If Err.Number <> 0 Then MsgBox(Err.Description, 48, Label2.Text)
     If Sprache = 0 Then
       Label6.Text = rs.Count & " Datensätze"
     End If

@@ -36,6 +36,14 @@ Public Class MainWindowTests
                 f.TextBox2.Text = "Clara"
                 f.Button1.PerformClick()
                 Assert.Equal("Clara|27", Rows("SELECT Name, Jahre FROM [Kunden] WHERE [Jahre] = 27").Single())
+                ClickCell(f, 2, 1)
+                f.TextBox2.Text = "12345"
+                f.Button1.PerformClick()
+                Assert.Equal("Clara|12345", Rows("SELECT Name, Jahre FROM [Kunden] WHERE [Name] = 'Clara'").Single())
+                ClickCell(f, 2, 1)
+                f.TextBox2.Text = "zwölf"
+                f.Button1.PerformClick()
+                Assert.Equal({f.Label2.Text, "zwölf", "Clara|12345"}, {Shown.Last(), f.TextBox2.Text, Rows("SELECT Name, Jahre FROM [Kunden] WHERE [Name] = 'Clara'").Single()})
                 f.Button28.PerformClick()
                 Assert.Contains("varchar|||", Rows("SELECT * FROM [Kunden]").Select(Function(r) r.Replace("False", "")))
                 ClickCell(f, 0, 0)
@@ -70,6 +78,14 @@ Public Class MainWindowTests
                 f.DataGrid1.CurrentCell = New DataGridCell(0, 1)
                 f.Button22.PerformClick()
                 Assert.Equal({"Carla", "Anna", "Bernd"}, rs.Cast(Of FieldCollection)().Select(Function(r) r("Name").ToString()).ToArray())
+                Assert.True(count("<=31") = 2, "filter <=31, as long as the int field's size")
+                f.TextBox4.Text = "<=31"
+                f.Button14.PerformClick()
+                Assert.Equal(2, rs.Count)
+                f.TextBox4.Text = New String("x"c, 21)
+                f.Button14.PerformClick()
+                Assert.Equal({0, 4}, {rs.Count, f.C1FlexGrid1.Rows.Count})
+                Assert.True(count(New String("x"c, 21)) = 0 And f.DataGrid1.TableStyles(0).GridColumnStyles.Count = 4, "filter longer than every field")
             End Sub)
     End Sub
 
@@ -100,9 +116,12 @@ Public Class MainWindowTests
                 grid.CurrentCell = grid.Rows(1).Cells(1)
                 GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f.C1FlexGrid1, {EventArgs.Empty})
                 Assert.Equal("31", f.TextBox3.Text)
-                f.TextBox3.Text = "32"
+                f.TextBox3.Text = "12345"
                 f.Button6.PerformClick()
-                Assert.Equal("Anna|32", Rows("SELECT Name, Jahre FROM [Kunden] WHERE [Name] = 'Anna'").Single())
+                Assert.Equal("Anna|12345", Rows("SELECT Name, Jahre FROM [Kunden] WHERE [Name] = 'Anna'").Single())
+                f.TextBox3.Text = "zwölf"
+                f.Button6.PerformClick()
+                Assert.Equal({f.Label2.Text, "Anna|12345"}, {Shown.Last(), Rows("SELECT Name, Jahre FROM [Kunden] WHERE [Name] = 'Anna'").Single()})
                 grid.CurrentCell = grid.Rows(0).Cells(1)
                 f.Button17.PerformClick()
                 Assert.Equal(3, f.ComboBox1.Items.Count)
@@ -124,6 +143,7 @@ Public Class MainWindowTests
                 Ui.Answer = DialogResult.Yes
                 f.MenuItem12.PerformClick()
                 Assert.Equal({"Anna", "Bernd"}, Rows("SELECT Name FROM [Kunden]"))
+                Assert.Equal({"Bernd", "RD 2|2"}, {f.C1FlexGrid1(0, 1), f.Label7.Text.Replace("DS", "RD")})
             End Sub)
     End Sub
 

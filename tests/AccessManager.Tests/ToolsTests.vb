@@ -25,7 +25,10 @@ Public Class ToolsTests
                 f.TextBox5.Text = "SELECT * FROM [Kunden] WHERE [Jahre] > 40"
                 Ui.InputText = "Alt"
                 f.Button25.PerformClick()
-                Assert.Equal({"Alt [Kunden]", "Aktive [Kunden]"}, Names(f.ListBox1.Items))
+                f.TextBox5.Text = "SELECT * FROM [Kunden] WHERE [Aktiv] = 0"
+                Ui.InputText = "Akt"
+                f.Button25.PerformClick()
+                Assert.Equal({"Alt [Kunden]", "Aktive [Kunden]", "Akt [Kunden]"}, Names(f.ListBox1.Items))
                 f.ListBox1.SelectedIndex = 0
                 Assert.Equal("SELECT * FROM [Kunden] WHERE [Jahre] > 40", f.TextBox5.Text)
                 f.Button24.PerformClick()
@@ -74,6 +77,17 @@ Public Class ToolsTests
                     Ui.Answer = DialogResult.Yes
                     f.Button27.PerformClick()
                     Assert.Equal({"anna", "Bernd", "Carla"}, Rows("SELECT Name FROM [Kunden]"))
+                    Rows("create table [Notizen] (Titel varchar(20), Text varchar(20))")
+                    Rows("INSERT INTO [Notizen] VALUES ('Anna', NULL)")
+                    oeffnen()
+                    SelectTable(f, "Notizen")
+                    f.Button12.PerformClick()
+                    f.MenuItem4.PerformClick()
+                    f.TextBox6.Text = "A"
+                    f.TextBox7.Text = "[x]"
+                    f.CheckBox1.Checked = False
+                    f.Button27.PerformClick()
+                    Assert.Equal({"[x]nna|"}, Rows("SELECT * FROM [Notizen]"))
                 Finally
                     Share = True
                 End Try
@@ -85,8 +99,13 @@ Public Class ToolsTests
         RunMainWindow(Sub(f)
                 Rows("INSERT INTO [Orte] VALUES ('Berlin')")
                 Rows("INSERT INTO [Orte] VALUES ('Bonn')")
+                Rows("ALTER TABLE [Orte] RENAME [Ort] TO [Ort Name]")
+                Rows("INSERT INTO [Kunden] (Name) VALUES ('Dora')")
                 SelectTable(f, "Kunden")
                 f.Button12.PerformClick()
+                ClickCell(f, 3, 1)
+                f.DataGrid1.ContextMenu.MenuItems(0).PerformClick()
+                Assert.Equal({"Jahre", ""}, {f.TextBox9.Text, f.TextBox10.Text})
                 ClickCell(f, 1, 1)
                 f.DataGrid1.ContextMenu.MenuItems(0).PerformClick()
                 Assert.True(f.Panel99.Visible)
@@ -99,7 +118,7 @@ Public Class ToolsTests
                 f.DataGrid1.ContextMenu.MenuItems(1).PerformClick()
                 Assert.True(f.Panel26.Visible)
                 f.ComboBox7.SelectedItem = "Orte"
-                f.ComboBox6.SelectedItem = "Ort"
+                f.ComboBox6.SelectedItem = "Ort Name"
                 Assert.Equal({"Berlin", "Bonn"}, Names(f.ComboBox8.Items))
                 f.ComboBox8.SelectedIndex = 1
                 f.Button34.PerformClick()
@@ -122,6 +141,12 @@ Public Class ToolsTests
                     f.TextBox12.Text = "Stadt"
                     f.ComboBox4.SelectedItem = "varchar(50)"
                     f.Button33.PerformClick()
+                    f.MenuItem33.PerformClick()
+                    Shown.Clear()
+                    f.Button33.PerformClick()
+                    Assert.Equal({f.Button33.Text}, Shown.ToArray())
+                    Assert.True(f.Panel33.Visible)
+                    f.Button32.PerformClick()
                 Finally
                     Share = True
                 End Try
@@ -180,11 +205,15 @@ Public Class ToolsTests
                 Dim f5 = Application.OpenForms.OfType(Of Form5)().Single()
                 f5.CheckBox1.Checked = True
                 f5.Button1.PerformClick()
+                TL.TextBox2.Text = "erste.CDB"
+                TL.Button1.PerformClick()
+                Assert.Equal(Device(folder) & "\erste.CDB", f5.TextBox1.Text)
+                f5.Button1.PerformClick()
                 TL.TextBox2.Text = "zweite"
                 TL.Button1.PerformClick()
                 Assert.Equal(Device(folder) & "\zweite.cdb", f5.TextBox1.Text)
                 f5.TextBox2.Text = "Liste"
-                f5.TextBox3.Text = "Eintrag"
+                f5.TextBox3.Text = "Order"
                 f5.Button2.PerformClick()
                 f5.MenuItem2.PerformClick()
                 Assert.Equal({"Liste"}, Names(f.ListView2.Items))
@@ -214,9 +243,10 @@ Public Class ToolsTests
                 f.MenuItem19.PerformClick()
                 Assert.Equal("", f.TextBox2.Text)
                 FocusX = 1
+                f.Width = 600
                 f.DataGrid1.CurrentRowIndex = 2
                 f.MenuItem17.PerformClick()
-                Assert.StartsWith("Carla" & vbTab & "27" & vbTab & "True" & vbTab, System.IO.File.ReadAllText(Path.Combine(ExeDir, "clipboard.ini")))
+                Assert.Equal("Carla" & vbTab & "27" & vbTab & "True" & vbTab & CDate("2022-07-03").ToString(), System.IO.File.ReadAllText(Path.Combine(ExeDir, "clipboard.ini")))
             End Sub)
     End Sub
 

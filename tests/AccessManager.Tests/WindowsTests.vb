@@ -55,6 +55,15 @@ Public Class WindowsTests
                 f.Button3.PerformClick()
                 f.Button6.PerformClick()
                 Assert.Equal("SELECT * FROM [Kunden] WHERE [Jahre] =", TEX5.Text)
+                Dim first = rs3
+                Dim again As New Form4
+                again.Show()
+                again.Activate()
+                For i = 1 To 100
+                    If rs3 IsNot first Then Exit For
+                    Pump()
+                Next
+                Assert.Equal(0, first.State)
             End Sub)
     End Sub
 
@@ -77,6 +86,11 @@ Public Class WindowsTests
                 f.ListView1.ContextMenu.MenuItems(4).PerformClick()
                 f.MenuItem2.PerformClick()
                 Assert.Contains("Artikel", MainModule.L2.Items.Cast(Of ListViewItem)().Select(Function(i) i.Text))
+                Shown.Clear()
+                f.Show()
+                f.MenuItem2.PerformClick()
+                Assert.Equal({"New DB/Table..."}, Shown.ToArray())
+                Assert.True(f.Visible)
             End Sub)
         Dim rs As New Recordset
         rs.Open("SELECT * FROM [Artikel]", Access_Manager.AccessManager.cn)
