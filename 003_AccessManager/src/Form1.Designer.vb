@@ -54,7 +54,8 @@ Partial Public Class Form1
 
         ' Table view (ID 1)
         Me.Panel22 = NewView()
-        Me.DataGrid1 = New DataGrid With {.Bounds = New Rectangle(0, 0, 240, 180), .ReadOnly = True, .CaptionVisible = False}
+        ' As on the device, a header click does not sort: the Sort button does.
+        Me.DataGrid1 = New DataGrid With {.Bounds = New Rectangle(0, 0, 240, 180), .ReadOnly = True, .CaptionVisible = False, .AllowSorting = False}
         Me.TextBox2 = New TextBox With {.Bounds = New Rectangle(2, 182, 190, 20)}
         Me.CheckBox2 = New CheckBox With {.Bounds = New Rectangle(2, 182, 190, 20), .Visible = False}
         Me.Button2 = New Button With {.Text = "...", .Bounds = New Rectangle(194, 182, 20, 20)}

@@ -25,7 +25,8 @@ Public Class Form5
         ListView1.Width = Me.Width - ListView1.Left * 2
         ListView1.Height = Me.Height - ListView1.Top - 4
 
-        Button5.Top = Me.Height - Button5.Height - 4
+        ' The help button sits at the bottom of the client area, which the menu does not take.
+        Button5.Top = Me.ClientSize.Height - Button5.Height - 4
 
         TextBox1.Width = Me.Width - TextBox1.Left - 4
         TextBox2.Width = Me.Width - TextBox2.Left - 4

@@ -30,6 +30,7 @@ Public Class MainWindowTests
                 Assert.True(f.Panel22.Visible)
                 Assert.EndsWith("3 Records", "3 " & f.Label6.Text.Split(" "c)(1).Replace("Datensätze", "Records"))
                 Assert.StartsWith("3 ", f.Label6.Text)
+                GetType(Control).GetMethod("OnMouseDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f.DataGrid1, {New MouseEventArgs(MouseButtons.Left, 1, 100, 5, 0)})
                 ClickCell(f, 2, 0)
                 Assert.Equal("Carla", f.TextBox2.Text)
                 Assert.Equal(3, rs.AbsolutePosition)
