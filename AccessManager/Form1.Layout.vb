@@ -1,4 +1,7 @@
 Imports System.Threading
+Imports System.Timers.Timer
+Imports System.Security.Cryptography
+Imports InTheHand.Data.Adoce
 Imports System.Data.Common
 Imports System.Data.OleDb
 Imports C1.Win.C1FlexGrid
