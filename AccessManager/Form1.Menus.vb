@@ -448,7 +448,7 @@ Partial Public Class Form1
     End Sub
 
     Private Sub MenuItem25_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem25.Click
-        Programminfo2()
+        Programminfo()
     End Sub
 
     Private Sub MenuItem26_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem26.Click

@@ -24,7 +24,7 @@ Public Class Kalender
 
   'Holt einen Pointer zum Fenster und transportiert es in das Kontrollfeld
 
-  Private Sub Form2_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+  Private Sub Kalender_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         If Sprache = 1 Then
             Label1.Text = "Calendar..."
             Label2.Text = "Paste:"

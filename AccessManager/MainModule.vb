@@ -91,19 +91,19 @@ Module MainModule
     ''' Gives the last folder of a path and keeps its trailing backslash, e.g. "\Storage Card\Data\"
     ''' gives "Data\". If no earlier backslash is found, Nothing is returned.
     ''' </summary>
-    Public Function verz11(ByVal dateipfad As String) As String
+    Public Function lastFolder(ByVal dateipfad As String) As String
 
         'liest das héchste Verzeichnis aus kompletten Dateipfad
         On Error Resume Next
         Dim i As Object
         If dateipfad = "\" Then
-            verz11 = "\"
+            lastFolder = "\"
             Exit Function
         End If
 
         For i = Len(dateipfad) - 2 To 1 Step -1
             If Mid(dateipfad, i, 1) = "\" Then
-                verz11 = Mid(dateipfad, i + 1, Len(dateipfad) - i)
+                lastFolder = Mid(dateipfad, i + 1, Len(dateipfad) - i)
                 Exit For
             End If
         Next i
@@ -147,7 +147,7 @@ Module MainModule
     ''' The last character is removed first. Returns the parent of the last folder without a
     ''' trailing backslash, e.g. "\Storage Card\Data\Sub\" gives "\Storage Card\Data".
     ''' </summary>
-    Public Function verz10(ByVal dateipfad As String) As String
+    Public Function parentFolder(ByVal dateipfad As String) As String
 
         'liest das héchste Verzeichnis aus kompletten Dateipfad
         On Error Resume Next
@@ -158,7 +158,7 @@ Module MainModule
             If Mid(dateipfad, i, 1) = "\" Then
                 zähler = zähler + 1
                 a = InStr(i + 1, dateipfad, "\")
-                verz10 = Mid(dateipfad, 1, a - 1)
+                parentFolder = Mid(dateipfad, 1, a - 1)
                 If zähler = 2 Then Exit Function
             End If
         Next i
@@ -268,14 +268,14 @@ Module MainModule
     ''' <summary>
     ''' The extension of a file name without the dot: "\x\data.cdb" gives "cdb".
     ''' </summary>
-    Public Function datei3(ByVal dateipfad As String) As String
+    Public Function fileExtension(ByVal dateipfad As String) As String
         Return Mid(System.IO.Path.GetExtension(dateipfad), 2)
     End Function
 
     ''' <summary>
     ''' The file name of a path: "\x\data.cdb" gives "data.cdb".
     ''' </summary>
-    Public Function datei12(ByVal dateipfad As String) As String
+    Public Function fileName(ByVal dateipfad As String) As String
         Return Mid(dateipfad, InStrRev(Replace(dateipfad, "/", "\"), "\") + 1)
     End Function
 
@@ -287,7 +287,7 @@ Module MainModule
         p.WaitForExit()
     End Sub
 
-    Public Sub Programminfo2()
+    Public Sub Programminfo()
         Dim n = System.Reflection.Assembly.GetExecutingAssembly().GetName()
         MsgBox(Application.ProductName & vbCrLf & "Version " & n.Version.ToString(), MsgBoxStyle.Information, "Info...")
     End Sub
@@ -312,7 +312,7 @@ End Module
 ''' <summary>
 ''' Sorts the files of a folder by name, ignoring case.
 ''' </summary>
-Public Class myReverserClass
+Public Class FileNameComparer
     Implements IComparer
 
     Public Function Compare(ByVal x As Object, ByVal y As Object) As Integer Implements IComparer.Compare

@@ -13,7 +13,7 @@ Public Class TreeList
     End Sub
 
 
-    Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub TreeList_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         initLanguage()
         display()
         Me.Refresh()
@@ -113,7 +113,7 @@ Public Class TreeList
         lastdir = targetDirectory
         Dirx(lastdir)
 
-        ListView1.Columns(0).Text = verz11(lastdir)
+        ListView1.Columns(0).Text = lastFolder(lastdir)
         ' The first row is ".." below the root, or the device name at the root. Both use image 4
         ' so they take the folder branch when selected.
         If lastdir <> "\" Then
@@ -144,7 +144,7 @@ Public Class TreeList
             If lastdir = "\" Then
                 rootNode.Text = startfolder(q)
             Else
-                rootNode.Text = verz11(startfolder(q))
+                rootNode.Text = lastFolder(startfolder(q))
             End If
             rootNode.ImageIndex = w
             ListView1.Items.Add(rootNode)
@@ -207,16 +207,14 @@ Public Class TreeList
         Dim files() As System.IO.FileInfo
 
         files = di.GetFiles(TextBox1.Text)
-        Dim clsReverser As IComparer
-        clsReverser = New myReverserClass()
-        Array.Sort(files, 0, files.Length, clsReverser)
+        Array.Sort(files, New FileNameComparer())
 
         Dim cdby As System.IO.FileInfo, fir As ListViewItem
         For Each cdby In files
             fir = New ListViewItem
             ListView1.Items.Add(fir)
             Dim x
-            x = datei3(cdby.FullName)
+            x = fileExtension(cdby.FullName)
             If LCase(x) = "cdb" Then
                 fir.ImageIndex = 5
             Else
@@ -247,7 +245,7 @@ Public Class TreeList
             anz = anz + 1
             fir = New ListViewItem
             ListView1.Items.Add(fir)
-            x = datei3(cdby)
+            x = fileExtension(cdby)
 
 
             If LCase(x) = "cdb" Then
@@ -256,7 +254,7 @@ Public Class TreeList
                 fir.ImageIndex = 6
             End If
 
-            fir.Text = datei12(cdby)
+            fir.Text = fileName(cdby)
             If anz <= 50 Then
                 fir.SubItems.Add(fileLen(cdby))
                 fir.SubItems.Add(FormatDateTime(System.IO.File.GetLastWriteTime(cdby), DateFormat.ShortDate))
@@ -303,7 +301,7 @@ Public Class TreeList
         If opensave = 2 Then
             ' In save mode, a name without the cdb extension (in any case) gets ".cdb" appended, so
             ' "data" becomes "data.cdb" and "data.CDB" stays.
-            If LCase(datei3(dropfile)) <> "cdb" Then
+            If LCase(fileExtension(dropfile)) <> "cdb" Then
                 dropfile = dropfile & ".cdb"
             End If
             TEX6.Text = dropfile
@@ -335,7 +333,7 @@ Public Class TreeList
             powerTree = False
             mouse(11)
             If x = ".." Then
-                olddir = dropVerz(verz10(lastdir))
+                olddir = dropVerz(parentFolder(lastdir))
                 lastdir = olddir
             Else
                 olddir = dropVerz(lastdir)

@@ -18,13 +18,13 @@ Public Class RulesTests
 
     <Fact>
     Public Sub FolderNamesOfDevicePaths()
-        Assert.Equal("Data\", verz11("\Storage Card\Data\"))
-        Assert.Equal("\", verz11("\"))
-        Assert.Equal("\Storage Card\Data", verz10("\Storage Card\Data\Sub\"))
+        Assert.Equal("Data\", lastFolder("\Storage Card\Data\"))
+        Assert.Equal("\", lastFolder("\"))
+        Assert.Equal("\Storage Card\Data", parentFolder("\Storage Card\Data\Sub\"))
         Assert.Equal("\Temp\", dropVerz("\Temp"))
         Assert.Equal("\Temp\", dropVerz("\Temp\"))
-        Assert.Equal("CDB", datei3("\Temp\data.CDB"))
-        Assert.Equal("", datei3("\Temp\data"))
+        Assert.Equal("CDB", fileExtension("\Temp\data.CDB"))
+        Assert.Equal("", fileExtension("\Temp\data"))
     End Sub
 
     <Fact>
