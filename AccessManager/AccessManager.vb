@@ -38,7 +38,7 @@ Module AccessManager
 
     Public Sub oeffnen()
         On Error Resume Next
-        mouse(11)
+        mouse(vbHourglass)
         ' The lists are emptied first, so a failed open leaves them empty.
         MainModule.L2.Items.Clear()
         MainModule.C2.Items.Clear()
@@ -67,7 +67,7 @@ Module AccessManager
         If Not Err.Number = 0 Then
             Dim CRLF As Object = Microsoft.VisualBasic.ControlChars.CrLf
             If Sprache = 0 Then MsgBox("Fehler: #" & Err.Number & " " & Err.Description & CRLF & CRLF & "Datenbank kann nicht geöffnet werden. Wahrscheinlich ein veraltetes Datenbankformat. Kopieren Sie die .MDB Datei erneut vom Desktop PC zum Pocket PC.")
-            If Sprache = 1 Then MsgBox("Error: #" & Err.Number & " " & Err.Description & CRLF & CRLF & "Can not open the Database file. Likely is it an old database format. Please copy new the database file (.MDB) from your Desktop PC to your Pocket PC.", 0)
+            If Sprache = 1 Then MsgBox("Error: #" & Err.Number & " " & Err.Description & CRLF & CRLF & "Can not open the Database file. Likely is it an old database format. Please copy new the database file (.MDB) from your Desktop PC to your Pocket PC.", vbOKOnly)
             mouse(0)
             Exit Sub
         End If

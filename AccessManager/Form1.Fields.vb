@@ -36,7 +36,7 @@ Partial Public Class Form1
             ' Only the first character is tested, so "1st" is rejected and "a1" passes. Sprache 0
             ' shows German text and 1 shows English.
             If IsNumeric(Mid(TextBox12.Text, 1, 1)) = True Then
-                MsgBox("Bitte keine Zahlen am Anfang des Feldnamens.", 64, "Feldname...")
+                MsgBox("Bitte keine Zahlen am Anfang des Feldnamens.", vbInformation, "Feldname...")
                 Exit Sub
             End If
 
@@ -45,7 +45,7 @@ Partial Public Class Form1
 
         If Sprache = 1 Then
             If IsNumeric(Mid(TextBox12.Text, 1, 1)) = True Then
-                MsgBox("Please don't use numbers at begin of fieldname.", 64, "Fieldname...")
+                MsgBox("Please don't use numbers at begin of fieldname.", vbInformation, "Fieldname...")
                 Exit Sub
             End If
         End If
@@ -53,7 +53,7 @@ Partial Public Class Form1
 
         Refresh()
 
-        mouse(11)
+        mouse(vbHourglass)
         ' Both grids are unbound before the recordsets behind them are closed and disposed, so
         ' neither grid keeps a closed recordset as its source.
         DataGrid1.DataSource = Nothing
@@ -83,7 +83,7 @@ Partial Public Class Form1
 
         rs.Open("ALTER TABLE [" + tabelle + "] ADD " & stbx & ComboBox4.SelectedItem, cn)
         ' A field the database refuses is reported, and the panel stays open for another name.
-        If Err.Number <> 0 Then mouse(0) : MsgBox(Err.Description, 48, Button33.Text) : Exit Sub
+        If Err.Number <> 0 Then mouse(0) : MsgBox(Err.Description, vbExclamation, Button33.Text) : Exit Sub
 
 
         If rs.State <> 0 Then rs.Close()
@@ -288,7 +288,7 @@ Partial Public Class Form1
         c = rs4.Count
 
 
-        mouse(11)
+        mouse(vbHourglass)
 
         ' AbsolutePosition is set from 1 to Count. An empty result adds no entries.
         For fld = 1 To c

@@ -24,7 +24,7 @@ Partial Public Class Form1
         If Sprache = 1 Then Label2.Text = "Form View: " & TableName
        
         Me.Refresh()
-        mouse(11)
+        mouse(vbHourglass)
                
         If rs.State Then rs.Close()
         rs = New Recordset
@@ -69,15 +69,13 @@ Partial Public Class Form1
                         numflag = False
 
                         If isnumber = False Then
-                            ' 23 and 16 are the codes getTypes shows as varchar and text. 11 is
-                            ' int.
-                            If FType = 23 Or FType = 16 Then
+                            If FType = DbType.StringFixedLength Or FType = DbType.String Then
                                 textflag = True : filters = 1
                             End If
                         End If
 
                         If isnumber = True Then
-                            If FType = 11 And (typetest = "=" Or typetest = ">" Or typetest = "<") Then
+                            If FType = DbType.Int32 And (typetest = "=" Or typetest = ">" Or typetest = "<") Then
                                 numflag = True : filters = 2
                             End If
                         End If
@@ -138,13 +136,13 @@ Partial Public Class Form1
                     numflag = False
 
                     If isnumber = False Then
-                        If FType = 23 Or FType = 16 Then
+                        If FType = DbType.StringFixedLength Or FType = DbType.String Then
                             textflag = True : filters = 1
                         End If
                     End If
 
                     If isnumber = True Then
-                        If FType = 11 And (typetest = "=" Or typetest = ">" Or typetest = "<") Then
+                        If FType = DbType.Int32 And (typetest = "=" Or typetest = ">" Or typetest = "<") Then
                             numflag = True : filters = 2
                         End If
                     End If
@@ -178,7 +176,7 @@ Partial Public Class Form1
 
         End If
         ' A filter or query that the database refuses is reported; the view shows no records.
-        If Err.Number <> 0 Then MsgBox(Err.Description, 48, Label2.Text)
+        If Err.Number <> 0 Then MsgBox(Err.Description, vbExclamation, Label2.Text)
 
 
         If Sprache = 0 Then Label7.Text = "DS " & rs.AbsolutePosition & "|" & rs.Count
@@ -237,7 +235,7 @@ Partial Public Class Form1
         If Sprache = 0 Then Label2.Text = "Abfrage: " & TableName
         If Sprache = 1 Then Label2.Text = "Query: " & TableName
         Me.Refresh()
-        mouse(11)
+        mouse(vbHourglass)
         openQuery()
         mouse(0)
 
@@ -257,7 +255,7 @@ Partial Public Class Form1
         If Sprache = 0 Then Label2.Text = "Eigenschaften: " & TableName
         If Sprache = 1 Then Label2.Text = "Properties: " & TableName
         Me.Refresh()
-        mouse(11)
+        mouse(vbHourglass)
         ' This uses its own recordset, so the record shown in rs is left as it is.
         rs2 = New Recordset
         If rs2.State Then rs2.Close()
@@ -299,20 +297,20 @@ Partial Public Class Form1
     ''' </summary>
     Function getTypes(ByVal types) 'Feldtyp als Text zurückgeben
         Select Case types
-            Case 3
+            Case DbType.Boolean
                 getTypes = "bit"
-            Case 6
+            Case DbType.DateTime
                 getTypes = "datetime"
-            Case 8
+            Case DbType.Double
                 getTypes = "float"
-            Case 10
+            Case DbType.Int16
                 getTypes = "smallint"
-            Case 11
+            Case DbType.Int32
                 getTypes = "int"
 
-            Case 23
+            Case DbType.StringFixedLength
                 getTypes = "varchar"
-            Case 16
+            Case DbType.String
                 getTypes = "text"
 
             Case Else
@@ -332,7 +330,7 @@ Partial Public Class Form1
 
         Power = False
 
-        mouse(11)
+        mouse(vbHourglass)
         ' It moves to record pos and then copies that record's values into the grid.
         rs.AbsolutePosition = pos
 

@@ -45,13 +45,13 @@ Partial Public Class Form1
         Err.Clear()
         rs.AbsolutePosition = row
         rs.Delete()
-        If Err.Number <> 0 Then MsgBox(Err.Description, 48, MenuItem12.Text & "...") : Exit Sub
+        If Err.Number <> 0 Then MsgBox(Err.Description, vbExclamation, MenuItem12.Text & "...") : Exit Sub
 
         '******
         If ID = 1 Then
             Refresh()
             DataGrid1.Visible = False
-            mouse(11)
+            mouse(vbHourglass)
             ' The source is cleared and then reassigned so the grid binds to rs anew after the
             ' delete.
             DataGrid1.DataSource = Nothing
@@ -85,25 +85,24 @@ Partial Public Class Form1
     '******************************************************************************************************
     Private Sub Button18_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button18.Click
         '11.11.04
-        Dim lineBreak As Object = Chr(13) & Chr(10)
         Dim s As Object
 
         ' Any Sprache other than 0 gets the English text.
         If Sprache = 0 Then
-            s = "* = Alles" & lineBreak
+            s = "* = Alles" & vbCrLf
             s += "Wort eingeben und Tabelle oder Formular neu öffnen. "
             s += "Bei Zahlen: (>,<,=,>=,<=,<>) z.B. =100 oder >100 oder <>100  eingeben. "
             s += "Der Filterstring wird gespeichert. Nach Eingabe Tabelle oder Formuar neu öffnen.  "
             s += "Erweitertes Filtern: Abfrage erstellen."
         Else
-            s = "* = Open all" & lineBreak
+            s = "* = Open all" & vbCrLf
             s += "Please enter a word and open new the Table or Form. "
             s += "At numbers: (>,<,=,>=,<=,<>) i.e. =100 or > 100 or <> 100. "
             s += "The filter string would be saved. "
             s += "Extended filtering: please create a Query"
         End If
 
-        MsgBoxB(s, 32, "Filter...")
+        MsgBoxB(s, vbQuestion, "Filter...")
         unvisible()
     End Sub
     '******************************************************************************************************
@@ -323,14 +322,13 @@ Partial Public Class Form1
                 s &= rs.Fields(i - 1).ToString
                 ' Fields are tab-separated with no trailing tab. With 3 visible columns, fields 0
                 ' to 3 are joined with 3 tabs; with all columns visible, all fields.
-                If i < Z Then s &= Chr(9)
+                If i < Z Then s &= vbTab
             Next i
             Copyx = s
         End If
     End Sub
     Public Sub clipCopyCF()
         If FocusX = 4 Then
-            Dim lineBreak As Object = Chr(13) & Chr(10)
             Dim aa As Object = C1FlexGrid1.Selection.TopRow
             Dim Z As Object = C1FlexGrid1.Selection.BottomRow
             Dim i As Integer
@@ -339,7 +337,7 @@ Partial Public Class Form1
             ' the last.
             For i = aa To Z
                 s &= C1FlexGrid1.Item(i, 1)
-                If i < Z Then s &= lineBreak
+                If i < Z Then s &= vbCrLf
             Next i
             Copyx = s
         End If
@@ -413,7 +411,7 @@ Partial Public Class Form1
         ID = -1
         Annimation()
         Refresh()
-        mouse(11)
+        mouse(vbHourglass)
         DataGrid1.DataSource = Nothing
         C1FlexGrid1.DataSource = Nothing
         ' Every recordset and the connection are closed and disposed before the drop, so no open
@@ -436,7 +434,7 @@ Partial Public Class Form1
         cn.Open(dropfile)
         rs = New Recordset
         rs.Open("Drop Table [" & tabelle & "]", cn)
-        If Err.Number <> 0 Then MsgBox(Err.Description, 48, MenuItem21.Text & "...")
+        If Err.Number <> 0 Then MsgBox(Err.Description, vbExclamation, MenuItem21.Text & "...")
         rs.Close()
         cn.Close()
         mouse(0)

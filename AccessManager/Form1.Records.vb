@@ -28,7 +28,7 @@ Partial Public Class Form1
                         rs.Fields.Item(col).Value = Mid(TextBox2.Text, 1, leng)
                 End Select
                 rs.Update()
-                If Err.Number <> 0 Then MsgBox(Err.Description, 48, Label2.Text) : Exit Sub
+                If Err.Number <> 0 Then MsgBox(Err.Description, vbExclamation, Label2.Text) : Exit Sub
             End If
             ' The soft input panel is only used when tast is set.
             If tast = True Then InputPanel1.Enabled = False
@@ -87,7 +87,7 @@ Partial Public Class Form1
         If Not rs4 Is Nothing AndAlso Not rs4.State = 0 Then rs4.Close()
         rs4 = New Recordset
         ' Brackets around the table name allow names that contain spaces.
-        rs4.Open("SELECT * FROM [" & tab & "]", cn, 3)
+        rs4.Open("SELECT * FROM [" & tab & "]", cn, LockType.Optimistic)
         For Each f As Field In rs4.Fields
             x = f.Name.ToString
             ComboBox5.Items.Add(x)
@@ -144,7 +144,7 @@ Partial Public Class Form1
         On Error Resume Next
         rs.Fields.Item(row).Value = Mid(TextBox3.Text, 1, leng)
         rs.Update()
-        If Err.Number <> 0 Then MsgBox(Err.Description, 48, Label2.Text) : Exit Sub
+        If Err.Number <> 0 Then MsgBox(Err.Description, vbExclamation, Label2.Text) : Exit Sub
         ' Column 1 of the grid holds the field values.
         C1FlexGrid1(row, 1) = TextBox3.Text
         If tast = True Then InputPanel1.Enabled = False
@@ -312,20 +312,19 @@ Partial Public Class Form1
         Dim x = ListView1.SelectedIndices(0)
         Dim n = vbCrLf
         Dim y
-        If Sprache = 0 Then y = MsgBox("Möchten Sie den Eintrag:" & n & n & """" & ListView1.Items(x).Text & """" & n & n & "enfernen?", 36, "Entfernen...")
-        If Sprache = 1 Then y = MsgBox("Would you like remove this entry:" & n & n & """" & ListView1.Items(x).Text & """", 36, "Remove...")
-        ' MsgBox style 36 asks Yes/No. A result of 7 is No, and any other answer removes the entry
-        ' and saves the list.
-        If Not y = 7 Then ListView1.Items.RemoveAt(x) : saveList()
+        If Sprache = 0 Then y = MsgBox("Möchten Sie den Eintrag:" & n & n & """" & ListView1.Items(x).Text & """" & n & n & "enfernen?", vbQuestion Or vbYesNo, "Entfernen...")
+        If Sprache = 1 Then y = MsgBox("Would you like remove this entry:" & n & n & """" & ListView1.Items(x).Text & """", vbQuestion Or vbYesNo, "Remove...")
+        ' Any answer but No removes the entry and saves the list.
+        If Not y = vbNo Then ListView1.Items.RemoveAt(x) : saveList()
 
     End Sub
 
     Private Sub cmenuItem4_Click(ByVal Sender As System.Object, ByVal e As System.EventArgs)
         Dim y
-        If Sprache = 0 Then y = MsgBox("Möchten Sie die komplette Liste löschen? Die Dateien selbst werden nicht gelöscht.", 36, "Liste löschen...")
-        If Sprache = 1 Then y = MsgBox("Would you like delete this complete list? The files will not delete.", 36, "Clear list...")
+        If Sprache = 0 Then y = MsgBox("Möchten Sie die komplette Liste löschen? Die Dateien selbst werden nicht gelöscht.", vbQuestion Or vbYesNo, "Liste löschen...")
+        If Sprache = 1 Then y = MsgBox("Would you like delete this complete list? The files will not delete.", vbQuestion Or vbYesNo, "Clear list...")
         ' Only the list is cleared and saved. The files on disk stay.
-        If Not y = 7 Then ListView1.Items.Clear() : saveList()
+        If Not y = vbNo Then ListView1.Items.Clear() : saveList()
     End Sub
 
     Sub buttontrue()
@@ -366,7 +365,7 @@ Partial Public Class Form1
     End Sub
 
     Private Sub Button17_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button17.Click
-        mouse(11)
+        mouse(vbHourglass)
         ComboBox1.Visible = False
         ' The old binding is cleared before the combo box is bound to the new table.
         ComboBox1.DataSource = Nothing
@@ -407,7 +406,7 @@ Partial Public Class Form1
         On Error Resume Next
         rs.Fields(row).Value = C1FlexGrid1(row, 1)
         rs.Update()
-        If Err.Number <> 0 Then MsgBox(Err.Description, 48, Label2.Text)
+        If Err.Number <> 0 Then MsgBox(Err.Description, vbExclamation, Label2.Text)
         If tast = True Then InputPanel1.Enabled = False
     End Sub
 
@@ -442,7 +441,7 @@ Partial Public Class Form1
         ' keys get Count + 1, so 41 records give 42. Types not listed here leave x unset.
         Select Case rs.Fields(0).Type
             Case DbType.Boolean : x = 0
-            Case DbType.DateTime : x = FormatDateTime(Now, 2)
+            Case DbType.DateTime : x = FormatDateTime(Now, DateFormat.ShortDate)
             Case DbType.Double
                 x = 3.14
             Case DbType.Int16

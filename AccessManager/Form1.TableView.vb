@@ -140,7 +140,7 @@ Partial Public Class Form1
       Label2.Text = ("Table View: ") & TableName
     End If
     Refresh()
-    mouse(11)
+    mouse(vbHourglass)
 
     DataGrid1.DataSource = Nothing
 
@@ -192,7 +192,7 @@ Partial Public Class Form1
             x = False
             x1 = False
             If fi = False Then
-              If fi2 = 23 Or fi2 = 16 Then
+              If fi2 = DbType.StringFixedLength Or fi2 = DbType.String Then
                 x = True
                 fild = 1
               End If
@@ -200,7 +200,7 @@ Partial Public Class Form1
 
             If fi = True Then
               ' ALLE NUMMERISCHE SPALTEN UND ABFRAGE BEGINNT MIT NUMMER 
-              If (fi2 = 11) And (x3 = "=" Or x3 = ">" Or x3 = "<") Then
+              If (fi2 = DbType.Int32) And (x3 = "=" Or x3 = ">" Or x3 = "<") Then
                 x1 = True
                 fild = 2
               End If
@@ -247,7 +247,7 @@ Partial Public Class Form1
           x = False
           x1 = False
           If fi = False Then
-            If fi2 = 23 Or fi2 = 16 Then
+            If fi2 = DbType.StringFixedLength Or fi2 = DbType.String Then
               x = True
               fild = 1
             End If
@@ -255,7 +255,7 @@ Partial Public Class Form1
 
           If fi = True Then
             ' ALLE NUMMERISCHE SPALTEN UND ABFRAGE BEGINNT MIT NUMMER 
-            If (fi2 = 11) And (x3 = "=" Or x3 = ">" Or x3 = "<") Then
+            If (fi2 = DbType.Int32) And (x3 = "=" Or x3 = ">" Or x3 = "<") Then
               x1 = True
               fild = 2
             End If
@@ -289,7 +289,7 @@ Partial Public Class Form1
       End If
     End If
     ' A filter or query that the database refuses is reported; the view shows no records.
-    If Err.Number <> 0 Then MsgBox(Err.Description, 48, Label2.Text)
+    If Err.Number <> 0 Then MsgBox(Err.Description, vbExclamation, Label2.Text)
     If Sprache = 0 Then
       Label6.Text = rs.Count & " Datensätze"
     End If

@@ -64,12 +64,11 @@ Partial Public Class Form1
                             & "Word: " & wert & vbCrLf _
                             , vbYesNoCancel, "Replace?")
                         End If
-                        ' MsgBox returns 2 for Cancel and 7 for No. Cancel ends the whole run
-                        ' without the closing sound, and No skips only this field. Any other
-                        ' answer falls through to the replacement.
-                        If ReplaceMessage = 2 Then
+                        ' Cancel ends the whole run without the closing sound, and No skips only
+                        ' this field. Any other answer falls through to the replacement.
+                        If ReplaceMessage = vbCancel Then
                             Exit Sub
-                        ElseIf ReplaceMessage = 7 Then
+                        ElseIf ReplaceMessage = vbNo Then
                             GoTo finish
                         Else
                             'Do the replacement
@@ -140,7 +139,7 @@ finish:
         End If
 
         Me.Refresh()
-        Call mouse(11)
+        Call mouse(vbHourglass)
 
         ' The grids are unbound before their recordsets are closed. All recordsets and the
         ' connection are then disposed, so the ALTER runs on a fresh connection with nothing left
@@ -168,7 +167,7 @@ finish:
         ' The ALTER statement is executed through Recordset.Open on the new connection. oeffnen
         ' then reloads the view.
         rs.Open("ALTER TABLE [" & tabelle & "] TO [" & x & "]", cn)
-        If Err.Number <> 0 Then MsgBox(Err.Description, 48, MenuItem29.Text & "...")
+        If Err.Number <> 0 Then MsgBox(Err.Description, vbExclamation, MenuItem29.Text & "...")
 
 
         If tast Then
@@ -210,7 +209,7 @@ finish:
         End If
 
         Me.Refresh()
-        Call mouse(11)
+        Call mouse(vbHourglass)
 
         Panel22.Visible = False
         Panel44.Visible = False
@@ -250,7 +249,7 @@ finish:
         rs = New Recordset
         Err.Clear()
         rs.Open("ALTER TABLE [" & tabelle & "] RENAME [" & feldName & "] TO [" & x & "]", cn)
-        If Err.Number <> 0 Then MsgBox(Err.Description, 48, MenuItem30.Text & "...")
+        If Err.Number <> 0 Then MsgBox(Err.Description, vbExclamation, MenuItem30.Text & "...")
 
         If rs.State Then
             rs.Close()
@@ -287,21 +286,20 @@ finish:
 
 
         If Sprache = 0 Then
-            ' Style 32 adds the question icon to the Yes/No buttons.
-            x = MsgBox("Wollen Sie in der Tabelle: '" & tabelle & "' das Feld: '" & feldName & "' löschen?", 32 Or vbYesNo, "Löschen...")
+            x = MsgBox("Wollen Sie in der Tabelle: '" & tabelle & "' das Feld: '" & feldName & "' löschen?", vbQuestion Or vbYesNo, "Löschen...")
         End If
 
         If Sprache = 1 Then
-            x = MsgBox("Would you like delete this Field '" & feldName & "' in Table: '" & tabelle & "'", 32 Or vbYesNo, "Delete Field...")
+            x = MsgBox("Would you like delete this Field '" & feldName & "' in Table: '" & tabelle & "'", vbQuestion Or vbYesNo, "Delete Field...")
         End If
 
-        ' 7 is No. Any other result goes on to drop the field.
-        If x = 7 Then
+        ' Any result but No goes on to drop the field.
+        If x = vbNo Then
             Exit Sub
         End If
 
         Me.Refresh()
-        Call mouse(11)
+        Call mouse(vbHourglass)
 
         Panel22.Visible = False
         Panel44.Visible = False
@@ -340,7 +338,7 @@ finish:
         rs = New Recordset
         Err.Clear()
         rs.Open("ALTER TABLE [" & tabelle & "] DROP [" & feldName & "]", cn)
-        If Err.Number <> 0 Then MsgBox(Err.Description, 48, MenuItem32.Text & "...")
+        If Err.Number <> 0 Then MsgBox(Err.Description, vbExclamation, MenuItem32.Text & "...")
 
         If rs.State Then
             rs.Close()
@@ -393,7 +391,7 @@ finish:
            cr & cr & "Print the helpfile:" & cr & "Copy the file '" & datei & "' to your desktop pc and print it.")
         End If
 
-        MsgBoxB(x, 32, MenuItem6.Text & "...")
+        MsgBoxB(x, vbQuestion, MenuItem6.Text & "...")
         Exit Sub
 
     End Sub
@@ -486,7 +484,7 @@ finish:
             & " The column view is sort now." & cr
         End If
 
-        MsgBoxB(ret, 64, "Sort...")
+        MsgBoxB(ret, vbInformation, "Sort...")
 
     End Sub
 

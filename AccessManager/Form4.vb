@@ -186,6 +186,6 @@ Public Class Form4
             e2 = e2 & "Please use bracket [] for the Fieldnames, if you have space char in the Fieldname." & s
             e2 = e2 & "All word and command must be exactly and in the right sequence. See example. If work you Query then save it."
         End If
-        MsgBoxB(e2, 32, "SQL...")
+        MsgBoxB(e2, vbQuestion, "SQL...")
     End Sub
 End Class

@@ -99,10 +99,10 @@ Public Class Form5
                     ' If Sprache is neither 0 nor 1, no warning is shown, but the method still
                     ' exits.
                     If Sprache = 0 Then
-                        MsgBox("Tabelle: '" & TextBox2.Text & "' ist schon vorhanden, bitte wählen Sie einen anderen Tabellennamen.", 64, "Tabelle...")
+                        MsgBox("Tabelle: '" & TextBox2.Text & "' ist schon vorhanden, bitte wählen Sie einen anderen Tabellennamen.", vbInformation, "Tabelle...")
                     End If
                     If Sprache = 1 Then
-                        MsgBox("Table: '" & TextBox2.Text & "' exist, Please choice another tablename", 64, "Table...")
+                        MsgBox("Table: '" & TextBox2.Text & "' exist, Please choice another tablename", vbInformation, "Table...")
                     End If
 
                     rsTables.Close()
@@ -121,10 +121,10 @@ Public Class Form5
             If info = LCase(TextBox3.Text) Then
 
                 If Sprache = 0 Then
-                    MsgBox("Feld: '" & TextBox3.Text & "' ist schon vorhanden, bitte wählen Sie einen anderen Feldnamen.", 64, "Feldname...")
+                    MsgBox("Feld: '" & TextBox3.Text & "' ist schon vorhanden, bitte wählen Sie einen anderen Feldnamen.", vbInformation, "Feldname...")
                 End If
                 If Sprache = 1 Then
-                    MsgBox("Field: '" & TextBox3.Text & "' exist, please use another fieldname", 64, "Fieldname...")
+                    MsgBox("Field: '" & TextBox3.Text & "' exist, please use another fieldname", vbInformation, "Fieldname...")
                 End If
                 Exit Sub
 
@@ -136,10 +136,10 @@ Public Class Form5
         If IsNumeric(TextBox3.Text) Then
 
             If Sprache = 0 Then
-                MsgBox("Zahlen am Anfang des Feldes nicht erlaubt, bitte wählen Sie einen anderen Feldnamen.", 64, "Feldname...")
+                MsgBox("Zahlen am Anfang des Feldes nicht erlaubt, bitte wählen Sie einen anderen Feldnamen.", vbInformation, "Feldname...")
             End If
             If Sprache = 1 Then
-                MsgBox("Numbers as fieldname not allowable, please create another fieldname.", 64, "Fieldname...")
+                MsgBox("Numbers as fieldname not allowable, please create another fieldname.", vbInformation, "Fieldname...")
             End If
             Exit Sub
 
@@ -376,7 +376,7 @@ Public Class Form5
         Dim sql As Object
         Dim sql1 As String
 
-        mouse(11)
+        mouse(vbHourglass)
 
         rs3 = New Recordset
 
@@ -394,7 +394,7 @@ Public Class Form5
         ' created in the file.
         If Err.Number <> 0 And Err.Number <> 57 Then
             mouse(0)
-            MsgBox("Datenbankdatei konnte nicht erstellt werden. Bitte überprüfen Sie den Dateinamen." & vbCrLf & "Fehler: #" & Err.Number & " " & Err.Description, 64, "Datei erstellen...")
+            MsgBox("Datenbankdatei konnte nicht erstellt werden. Bitte überprüfen Sie den Dateinamen." & vbCrLf & "Fehler: #" & Err.Number & " " & Err.Description, vbInformation, "Datei erstellen...")
             Exit Sub
         End If
 
@@ -425,7 +425,7 @@ Public Class Form5
         mouse(0)
 
         ' A table that could not be created is reported; the form stays open for another try.
-        If Err.Number <> 0 Then MsgBox(Err.Description, 48, Me.Text) : oeffnen() : Exit Sub
+        If Err.Number <> 0 Then MsgBox(Err.Description, vbExclamation, Me.Text) : oeffnen() : Exit Sub
         ' The form is hidden before oeffnen runs.
         Me.Hide()
         oeffnen()

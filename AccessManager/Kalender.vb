@@ -98,7 +98,7 @@ Public Class Kalender
 
         rs.Fields(col).Value = hdr
         rs.Update()
-        If Err.Number <> 0 Then MsgBox(Err.Description, 48, Label1.Text) : Exit Sub
+        If Err.Number <> 0 Then MsgBox(Err.Description, vbExclamation, Label1.Text) : Exit Sub
         ' ID 1 and 3 decide which editor mirrors the value; ID 3 also writes it to row 1 of the
         ' grid.
         If AccessManager.ID = 1 Then

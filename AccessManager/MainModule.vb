@@ -236,7 +236,7 @@ Module MainModule
     End Function
 
     ''' <summary>
-    ''' 11 (vbHourglass) shows the wait cursor, anything else the default cursor.
+    ''' vbHourglass shows the wait cursor, anything else the default cursor.
     ''' </summary>
     Public Sub mouse(ByVal strState As Object)
         If strState = vbHourglass Then

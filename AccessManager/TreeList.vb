@@ -22,8 +22,8 @@ Public Class TreeList
         ComboBox1.Text = "*.cdb"
         Dim mgr, x As Object
         If Sprache = 0 Then mgr = "Mein " Else mgr = "My "
-        ' &H80000002 is HKEY_LOCAL_MACHINE. The device name read here labels the root row.
-        x = Trim(GetRegKeyX(&H80000002, "\Ident", "Name"))
+        ' The device name read here labels the root row.
+        x = Trim(GetRegKeyX(HKEY_LOCAL_MACHINE, "\Ident", "Name"))
         Geraet = mgr & x
         'Verzeichnis 
 
@@ -107,7 +107,7 @@ Public Class TreeList
 
     Sub LoadTree()
         On Error Resume Next
-        mouse(11)
+        mouse(vbHourglass)
         powerTree = False
         ListView1.Items.Clear()
         lastdir = targetDirectory
@@ -201,7 +201,7 @@ Public Class TreeList
             targetDirectory = "\"
         End If
         Me.Refresh()
-        mouse(11)
+        mouse(vbHourglass)
         Dim di As New System.IO.DirectoryInfo(target)
 
         Dim files() As System.IO.FileInfo
@@ -233,7 +233,7 @@ Public Class TreeList
             targetDirectory = "\"
         End If
         Me.Refresh()
-        mouse(11)
+        mouse(vbHourglass)
         Dim cdby As Object
         Dim fileNames() As String
         fileNames = System.IO.Directory.GetFiles(target, TextBox1.Text)
@@ -331,7 +331,7 @@ Public Class TreeList
         ' only fills in the filename box.
         If ListView1.Items(selx).ImageIndex < 5 Then
             powerTree = False
-            mouse(11)
+            mouse(vbHourglass)
             If x = ".." Then
                 olddir = dropVerz(parentFolder(lastdir))
                 lastdir = olddir
