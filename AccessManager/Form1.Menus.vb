@@ -421,11 +421,11 @@ Partial Public Class Form1
         rs3.Close()
         rsTables.Close()
         cn.Close()
-        CType(rs, InTheHand.ComObject).Dispose()
-        CType(rs2, InTheHand.ComObject).Dispose()
-        CType(rs3, InTheHand.ComObject).Dispose()
-        CType(rsTables, InTheHand.ComObject).Dispose()
-        CType(cn, InTheHand.ComObject).Dispose()
+        rs.Dispose()
+        rs2.Dispose()
+        rs3.Dispose()
+        rsTables.Dispose()
+        cn.Dispose()
 
         ' This fresh connection is used only for the drop and closed right after. oeffnen reopens
         ' the file.

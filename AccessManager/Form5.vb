@@ -221,8 +221,6 @@ Public Class Form5
         Dim ind
         ' Only the first selected item gets the new type.
         ind = Me.ListView1.SelectedIndices.Item(0)
-        Dim item344
-        item344 = Me.ListView1.Items(ind).Text
 
 
         Me.ListView1.Items(ind).SubItems(1).Text = "bit"
@@ -233,8 +231,6 @@ Public Class Form5
         On Error Resume Next
         Dim ind
         ind = Me.ListView1.SelectedIndices.Item(0)
-        Dim item344
-        item344 = Me.ListView1.Items(ind).Text
 
         Me.ListView1.Items(ind).SubItems(1).Text = "datetime"
     End Sub
@@ -242,8 +238,6 @@ Public Class Form5
         On Error Resume Next
         Dim ind
         ind = Me.ListView1.SelectedIndices.Item(0)
-        Dim item344
-        item344 = Me.ListView1.Items(ind).Text
 
         Me.ListView1.Items(ind).SubItems(1).Text = "float"
     End Sub
@@ -251,8 +245,6 @@ Public Class Form5
         On Error Resume Next
         Dim ind
         ind = Me.ListView1.SelectedIndices.Item(0)
-        Dim item344
-        item344 = Me.ListView1.Items(ind).Text
 
         Me.ListView1.Items(ind).SubItems(1).Text = "smallint"
     End Sub
@@ -260,8 +252,6 @@ Public Class Form5
         On Error Resume Next
         Dim ind
         ind = Me.ListView1.SelectedIndices.Item(0)
-        Dim item344
-        item344 = Me.ListView1.Items(ind).Text
 
 
         Me.ListView1.Items(ind).SubItems(1).Text = "int"
@@ -270,8 +260,6 @@ Public Class Form5
         On Error Resume Next
         Dim ind
         ind = Me.ListView1.SelectedIndices.Item(0)
-        Dim item344
-        item344 = Me.ListView1.Items(ind).Text
 
 
         Me.ListView1.Items(ind).SubItems(1).Text = "varchar(50)"
@@ -280,8 +268,6 @@ Public Class Form5
         On Error Resume Next
         Dim ind
         ind = Me.ListView1.SelectedIndices.Item(0)
-        Dim item344
-        item344 = Me.ListView1.Items(ind).Text
 
 
         Me.ListView1.Items(ind).SubItems(1).Text = "varchar(255)"
@@ -292,8 +278,6 @@ Public Class Form5
         On Error Resume Next
         Dim ind
         ind = Me.ListView1.SelectedIndices.Item(0)
-        Dim item344
-        item344 = Me.ListView1.Items(ind).Text
 
 
         Me.ListView1.Items(ind).SubItems(1).Text = "text"

@@ -77,7 +77,7 @@ Public Class Kalender
         On Error Resume Next
         Dim DTP_TIME As Date
         ' Only the short date is kept, so any time part from the picker is dropped.
-        DTP_TIME = CDate(FormatDateTime(CDate(DT_Picker.getDTP_Time(pStartDate_hWnd)), DateFormat.ShortDate))
+        DTP_TIME = CDate(FormatDateTime(DT_Picker.getDTP_Time(pStartDate_hWnd), DateFormat.ShortDate))
         ' A picker value that cannot be read as a date keeps the calendar open and stores nothing.
         If Err.Number <> 0 Then Exit Sub
         hide()

@@ -128,15 +128,13 @@ Module MainModule
     Public Function DriveExist(ByVal verzeichnis) As Boolean
 
 
-        'func. überprueft ob das Laufwerk mit dem Verzeichnis in Variable verzeichnisx existiert.
+        'func. überprueft ob das Laufwerk mit dem Verzeichnis in Variable verzeichnis existiert.
 
         ' Rückgabewert "true" ist das Laufwerk bereit.
         On Error Resume Next
-        Dim verzeichnisx As String
-        verzeichnisx = verzeichnis
-        Dim tasten As Object = GetFileAttributes(verzeichnisx)
+        Dim attributes As Object = GetFileAttributes(verzeichnis)
 
-        If tasten = 272 Then
+        If attributes = 272 Then
             DriveExist = True
         Else
             DriveExist = False
@@ -168,12 +166,7 @@ Module MainModule
     ''' Writes Copyx as Unicode to clipboard.ini. The writer is closed before clipcopy.exe starts.
     ''' </summary>
     Public Sub clipCopy()
-        Dim objx As Object
-        Dim writer As StreamWriter
-        Dim pathx As String
-        pathx = Pfad & "clipboard.ini"
-        objx = New StreamWriter(pathx, False, System.Text.Encoding.Unicode)
-        writer = objx
+        Dim writer As New StreamWriter(Pfad & "clipboard.ini", False, System.Text.Encoding.Unicode)
         writer.Write(Copyx)
         writer.Flush()
         writer.Close()
@@ -186,12 +179,7 @@ Module MainModule
     ''' </summary>
     Public Function clipPaste() As Object
         Shellx(Pfad & "clippaste.exe", "")
-        Dim objx As Object
-        Dim reader As StreamReader
-        Dim pathx As String
-        pathx = apath() & "clipboard.ini"
-        objx = New StreamReader(pathx, System.Text.Encoding.Default)
-        reader = objx
+        Dim reader As New StreamReader(apath() & "clipboard.ini", System.Text.Encoding.Default)
         Copyx = reader.ReadToEnd()
         reader.Close()
         clipPaste = Copyx

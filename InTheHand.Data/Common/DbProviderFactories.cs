@@ -84,8 +84,7 @@ namespace InTheHand.Data.Common
             }
 
             // reflection one by one, checking the type for what interfaces and classes it contains ...
-            string[] installedSqlCeProviders = (string[])names.ToArray(typeof(string));
-            foreach (string name in installedSqlCeProviders)
+            foreach (string name in names)
             {
                 DbProviderSupportedClasses dbProviderClass = new DbProviderSupportedClasses();
                 ProviderInfo info = new ProviderInfo();
