@@ -1,5 +1,5 @@
 ''' <summary>
-''' The jobs of the main window, through Form1 as the program builds it.
+''' The main window's views and files, through Form1 as the program builds it.
 ''' </summary>
 Public Class MainWindowTests
 

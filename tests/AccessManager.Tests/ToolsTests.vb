@@ -1,6 +1,6 @@
 ''' <summary>
-''' The main window's remaining jobs: queries, search and replace, links, structure, new database,
-''' clipboard, help. Where the shareware state refuses a job, the test goes behind the refusal.
+''' The main window's tools: queries, search and replace, links, structure, new database,
+''' clipboard, help. Where the shareware state refuses a tool, the test goes behind the refusal.
 ''' </summary>
 Public Class ToolsTests
 
