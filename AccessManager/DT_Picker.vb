@@ -13,7 +13,7 @@ Module DT_Picker
     ''' Puts a picker of the given size into the panel whose text is panelName, in the newest
     ''' open form that has one; returns the picker's handle.
     ''' </summary>
-    Public Function Load_DTPicker2(ByVal formHandle As IntPtr, ByVal panelName As String, ByVal top As Integer, ByVal width As Integer, ByVal height As Integer) As IntPtr
+    Public Function Load_DTPicker(ByVal formHandle As IntPtr, ByVal panelName As String, ByVal top As Integer, ByVal width As Integer, ByVal height As Integer) As IntPtr
         Dim panel As Control = Nothing
         For Each f As Form In Application.OpenForms
             panel = If(f.Controls.Cast(Of Control)().FirstOrDefault(Function(c) c.Text = panelName), panel)

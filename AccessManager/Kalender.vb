@@ -42,7 +42,7 @@ Public Class Kalender
     Panel1.Text = "pnlStartDate"
     ' The native window is found by its caption, so Me.Text must be set before this line.
     Form_hWnd = FindWindow(Nothing, Me.Text.ToCharArray())
-    pStartDate_hWnd = DT_Picker.Load_DTPicker2(Form_hWnd, Panel1.Text, 0, Panel1.Size.Width, Panel1.Size.Height)
+    pStartDate_hWnd = DT_Picker.Load_DTPicker(Form_hWnd, Panel1.Text, 0, Panel1.Size.Width, Panel1.Size.Height)
     DT_Picker.DTPicker_SetDate(pStartDate_hWnd, AccessManager.datex)
         vorne(Me, "#NETCF_AGL_BASE_")
     End Sub
