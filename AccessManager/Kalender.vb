@@ -83,9 +83,6 @@ Public Class Kalender
         hide()
         ' datex is kept so that the next activation opens the picker at this date.
         AccessManager.datex = DTP_TIME
-        Dim monat, jahr
-        monat = DateAndTime.Month(AccessManager.datex)
-        jahr = DateAndTime.Year(AccessManager.datex)
         Dim hdr
 
         ' RadioButton1 starts checked, so one of the two branches sets hdr.
