@@ -441,7 +441,7 @@ Partial Public Class Form1
 
         If ListView1.Items.Count > 0 Then
 
-            Panel00.Left = 108
+            Panel00.Left = 0
             Panel00.Top = 16
 
             Panel00.Visible = True

@@ -18,7 +18,7 @@ Namespace C1.Win.C1FlexGrid
     Public Class C1FlexGrid
         Inherits UserControl
 
-        Friend ReadOnly Grid As New DataGridView
+        Friend ReadOnly Grid As New FixedColumnGrid
 
         ''' <summary>
         ''' Raised when the user has edited a cell.
@@ -32,6 +32,7 @@ Namespace C1.Win.C1FlexGrid
             Grid.AllowUserToAddRows = False
             Grid.AllowUserToDeleteRows = False
             Grid.ColumnCount = 2
+            Grid.Columns(0).ReadOnly = True
             Controls.Add(Grid)
             AddHandler Grid.CellEndEdit, Sub(s, e) RaiseEvent AfterEdit(Me, New RowColEventArgs(e.RowIndex, e.ColumnIndex))
             AddHandler Grid.Click, Sub(s, e) OnClick(e)
@@ -153,6 +154,23 @@ Namespace C1.Win.C1FlexGrid
             Next
         End Sub
 
+    End Class
+
+    ''' <summary>
+    ''' Column 0 acts as the device grid's fixed column: read-only, and a click in it makes the
+    ''' row's value cell (column 1) current, as Row and Col always point at a value.
+    ''' </summary>
+    Friend Class FixedColumnGrid
+        Inherits DataGridView
+
+        Protected Overrides Sub OnMouseDown(ByVal e As MouseEventArgs)
+            MyBase.OnMouseDown(e)
+            If CurrentCellAddress.X <> 0 Then Exit Sub
+            ' Set as a click sets it, so the names are not scrolled out of view.
+            SetCurrentCellAddressCore(1, CurrentCellAddress.Y, True, False, True)
+            ClearSelection()
+            CurrentCell.Selected = True
+        End Sub
     End Class
 
     Public Class CellRange

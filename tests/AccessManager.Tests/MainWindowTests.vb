@@ -14,6 +14,9 @@ Public Class MainWindowTests
                 Assert.True(f.Button12.Enabled And f.Button14.Enabled And f.Button15.Enabled)
                 Assert.Empty(Shown)
                 f.Button11.PerformClick()
+                f.Button3.PerformClick()
+                Assert.Equal(0, f.Panel00.Left)
+                f.Button11.PerformClick()
                 f.ListView1.Items.Add(Device(bad))
                 f.ListView1.Items(1).Selected = True
                 f.Button4.PerformClick()
@@ -114,6 +117,14 @@ Public Class MainWindowTests
                 f.Button9.PerformClick()
                 Assert.Equal(1, rs.AbsolutePosition)
                 Dim grid = CType(f.C1FlexGrid1.Controls(0), DataGridView)
+                Dim seitName = grid.GetCellDisplayRectangle(0, 3, False)
+                For Each handler In {"OnMouseDown", "OnMouseUp"}
+                    GetType(Control).GetMethod(handler, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(grid, {New MouseEventArgs(MouseButtons.Left, 1, seitName.X + 5, seitName.Y + 5, 0)})
+                Next
+                GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(grid, {EventArgs.Empty})
+                Dim calendar = Application.OpenForms.OfType(Of Kalender)().Single(Function(k) k.Visible)
+                Assert.Equal({CStr(f.C1FlexGrid1(3, 1)), "2020-05-01"}, {f.TextBox3.Text, calendar.Panel1.Controls.OfType(Of DateTimePicker)().Single().Value.ToString("yyyy-MM-dd")})
+                calendar.Button1.PerformClick()
                 grid.CurrentCell = grid.Rows(1).Cells(1)
                 GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f.C1FlexGrid1, {EventArgs.Empty})
                 Assert.Equal("31", f.TextBox3.Text)
